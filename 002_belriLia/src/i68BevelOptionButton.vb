@@ -1,0 +1,442 @@
+Imports System.Threading
+Imports System.Drawing.Drawing2D
+Imports System.Drawing
+Imports System.ComponentModel
+
+''' <summary>
+''' Panel-based toggle button. Each click flips IsSelected and flashes a pressed border for 250 ms.
+''' The border is the full BorderSize when unselected, half of it when selected, and 1 while
+''' pressed.
+''' </summary>
+<DefaultEvent("Click")> _
+<ToolboxBitmap(GetType(Panel))> _
+Public Class i68BevelOptionButton
+    Inherits Panel
+    '*----------------------------*
+    '| Private Fields
+    '*----------------------------*
+
+    Private _BorderColor As Color
+    Private _BorderStyle As ButtonBorderStyle = ButtonBorderStyle.None
+    Private _BorderSize As Single
+    Private _SelectedBackColor As Color
+    Private _UnselectedBackColor As Color
+    Private _Text As String
+    Private _IsRaised As Boolean
+    Private _IsSelected As Boolean
+    Private _IsMouseActive As Boolean
+    Private _HoverColor As Color
+    Private LightColor As Color
+    Private DarkColor As Color
+    Private GrayedBackcolor As Color = Color.Gray
+    ''' <summary>
+    ''' Field initialisers run in order, so GrayedBackcolor is already Gray here.
+    ''' </summary>
+    Private GrayedForecolor As Color = ControlPaint.Light(GrayedBackcolor, 0.8)
+    Private SelectedBorderSize As Single
+    Private RaisedBorderSize As Single
+    Private StoredBackcolor As Color
+    Private StoredForecolor As Color
+    ''' <summary>
+    ''' Hover setting saved before Disable turns hover off, and restored by Enable.
+    ''' </summary>
+    Private StoredIsMouseActive As Boolean
+
+    Private IsMouseOn As Boolean
+
+
+#Region "Properties"
+    Public Enum DisabledModes
+        None
+        BackcolorOnly
+        ForecolorOnly
+        Full
+    End Enum
+
+    Public Property DisabledMode As DisabledModes
+
+    <Browsable(False)> _
+    <EditorBrowsable(EditorBrowsableState.Never)> _
+    Overrides Property BackColor() As Color
+        Get
+            Return MyBase.BackColor
+        End Get
+        Set(ByVal value As Color)
+            MyBase.BackColor = value
+            ' Hover and grey colours are never stored, so leaving the control or calling Enable
+            ' returns to the last ordinary colour.
+            If value <> HoverColor And value <> GrayedBackcolor Then StoredBackcolor = value
+            ' Every BackColor change also recomputes LightColor and DarkColor through the
+            ' BorderColor setter.
+            BorderColor = value
+            If DesignMode Then Refresh()
+        End Set
+    End Property
+
+
+    <Description("The border color used to paint the control.")> _
+    <Category("Appearance")> _
+    <DefaultValue(GetType(Color), "WindowFrame")> _
+    Property BorderColor() As Color
+        Get
+            Return Me._BorderColor
+        End Get
+        Set(ByVal value As Color)
+            Me._BorderColor = value
+            Me.LightColor = ControlPaint.Light(value, 0.4F)
+            Me.DarkColor = ControlPaint.Dark(value, 0.1F)
+            If Me.DesignMode Then Me.Invalidate()
+        End Set
+    End Property
+
+    <Category("Appearance")> _
+      <Description("The dimension of the border.")> _
+      <DefaultValue(4)> _
+      Property BorderSize() As Single
+        Get
+            Return Me._BorderSize
+        End Get
+        Set(ByVal value As Single)
+            Me._BorderSize = value
+            If Me._BorderSize > 10 Then Me._BorderSize = 2
+            ' Sizes above 10 fall back to 2. The selected border is half the size rounded down,
+            ' e.g. 5 gives 2. RaisedBorderSize is not derived from it and stays 1.
+            Me.SelectedBorderSize = Int(Me._BorderSize / 2)
+            If Me.DesignMode Then Me.Invalidate()
+        End Set
+    End Property
+
+
+    <Category("Appearance")> _
+    <Description("The style of the border.")> _
+    <DefaultValue(5)> _
+    Overridable Property BorderStyle() As ButtonBorderStyle
+        Get
+            Return Me._BorderStyle
+        End Get
+        Set(ByVal value As ButtonBorderStyle)
+            Me._BorderStyle = value
+            If Me.DesignMode Then Me.Invalidate()
+        End Set
+    End Property
+
+    Overrides Property ForeColor() As Color
+        Get
+            Return MyBase.ForeColor
+        End Get
+        Set(ByVal value As Color)
+            MyBase.ForeColor = value
+            ' The grey fore colour is not stored, so Enable can put back the one used before
+            ' Disable.
+            If MyBase.ForeColor <> GrayedForecolor Then StoredForecolor = value
+            If DesignMode Then Refresh()
+        End Set
+    End Property
+
+    <DefaultValue(GetType(Color), "WindowFrame")> _
+    <Description("The color used when mouse is over the control.")> _
+    <Category("Appearance")> _
+    Property HoverColor() As Color
+        Get
+            Return Me._HoverColor
+        End Get
+        Set(ByVal value As Color)
+            Me._HoverColor = value
+            If Me.DesignMode Then Me.Invalidate()
+        End Set
+    End Property
+
+    <Description("Definisce se il controllo deve reagire o no al passaggio del mouse")> _
+    <Category("Layout")> _
+    <DefaultValue(False)> _
+    Public Property IsMouseActive As Boolean
+        Get
+            Return _IsMouseActive
+        End Get
+        Set(ByVal value As Boolean)
+            ' Turning hover on rebuilds the bevel colours from the current back colour.
+            If value = True Then BorderColor = BackColor
+            _IsMouseActive = value
+            ' Only recorded while enabled, so Disable clearing hover leaves the saved value in
+            ' place for Enable.
+            If Enabled Then
+                StoredIsMouseActive = value
+            End If
+            If Me.DesignMode Then Invalidate()
+        End Set
+    End Property
+
+    <Browsable(False)> _
+    <EditorBrowsable(EditorBrowsableState.Never)> _
+    Private Property IsRaised As Boolean
+        Get
+            Return Me._IsRaised
+        End Get
+        Set(ByVal value As Boolean)
+            Me._IsRaised = value
+            Me.Invalidate()
+        End Set
+    End Property
+
+    <Description("Imposta lo stato 'premuto' del pulsante")> _
+    <Category("Layout")> _
+    <DefaultValue(False)> _
+    Public Property IsSelected As Boolean
+        Get
+            Return Me._IsSelected
+        End Get
+        Set(ByVal value As Boolean)
+            Me._IsSelected = value
+            If IsSelected = True Then
+                ' Changing BackColor also updates StoredBackcolor, so after hover ends the control
+                ' returns to the selected or unselected colour.
+                BackColor = SelectedBackColor
+            Else
+                BackColor = UnselectedBackColor
+            End If
+            Me.Invalidate()
+        End Set
+    End Property
+
+    <Category("Appearance")> _
+    <DefaultValue(GetType(Color), "WindowFrame")> _
+    <Description("The backcolor used to paint the control when it is selected.")> _
+    Property SelectedBackColor() As Color
+        Get
+            Return Me._SelectedBackColor
+        End Get
+        Set(ByVal value As Color)
+            Me._SelectedBackColor = value
+            ' Applied at once only when it matches the current state. Otherwise it is used at the
+            ' next toggle.
+            If IsSelected Then BackColor = value
+            If Me.DesignMode Then Me.Invalidate()
+        End Set
+    End Property
+
+    <Category("Appearance")> _
+    <DefaultValue(GetType(Color), "WindowFrame")> _
+    <Description("The backcolor used to paint the control when it is selected.")> _
+    Property UnselectedBackColor() As Color
+        Get
+            Return Me._UnselectedBackColor
+        End Get
+        Set(ByVal value As Color)
+            Me._UnselectedBackColor = value
+            If Not IsSelected Then BackColor = value
+            If Me.DesignMode Then Me.Invalidate()
+        End Set
+    End Property
+
+    <Browsable(True)> _
+    <EditorBrowsable(EditorBrowsableState.Always)> _
+    <Category("Appearance")> _
+    <Description("The text of the button.")> _
+    Overrides Property Text() As String
+        Get
+            Return Me._Text
+        End Get
+        Set(ByVal value As String)
+            Me._Text = value
+            Me.Invalidate()
+        End Set
+    End Property
+
+    Protected Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
+        MyBase.OnPaintBackground(e)
+        Me.Draw3DBorder()
+        ' VB compares Nothing as equal to "", so text that was never set also skips drawing.
+        If Me.Text <> "" Then Me.DrawString()
+    End Sub
+
+    Protected Overrides Sub OnClick(e As EventArgs)
+        ' The selection flips before Click handlers run, so they read the state after the toggle.
+        IsSelected = Not IsSelected
+        IsRaised = Not IsRaised
+        MyBase.OnClick(e)
+        ' The handler runs synchronously inside this call, so the click returns only after the
+        ' pressed flash has ended.
+        RaiseEvent RaisedTimerEnabled()
+        ' The IsSelected setter above replaced the hover colour. It is put back while the pointer
+        ' stays over the control.
+        If IsMouseActive = True And IsMouseOn = True Then BackColor = HoverColor
+        Invalidate()
+    End Sub
+
+    Protected Overrides Sub OnMouseEnter(e As EventArgs)
+        ' There is no Enabled check here. Disable turns IsMouseActive off instead, so a disabled
+        ' button ignores hover.
+        If IsMouseActive = True Then
+            BackColor = HoverColor
+            ' The BackColor setter above reset the bevel colours, so the hover bevel must be
+            ' assigned after it.
+            LightColor = ControlPaint.Light(HoverColor, 0.42)
+            DarkColor = ControlPaint.Dark(HoverColor, 0.62)
+            Invalidate()
+        End If
+        IsMouseOn = True
+        MyBase.OnMouseEnter(e)
+    End Sub
+
+    Protected Overrides Sub OnMouseLeave(e As EventArgs)
+        If (IsMouseActive) Then
+            ' Reached while disabled only if IsMouseActive was set True after Disable. The grey
+            ' colour is kept then.
+            If Enabled = True Then
+                BackColor = StoredBackcolor
+            Else
+                BackColor = GrayedBackcolor
+            End If
+            LightColor = ControlPaint.Light(BackColor, 0.4)
+            DarkColor = ControlPaint.Dark(BackColor, 0.1)
+            Invalidate()
+        End If
+        IsMouseOn = False
+        MyBase.OnMouseLeave(e)
+    End Sub
+#End Region
+
+#Region "Timer"
+    Private Event RaisedTimerEnabled()
+    Private Sub HandleIsRaisedTime() Handles Me.RaisedTimerEnabled
+        ' Refresh paints the pressed border at once. A queued paint would only run after the sleep
+        ' and after IsRaised is reset, so it would never show.
+        Me.Refresh()
+        ' Blocks the calling thread for 250 ms while the pressed border stays on screen.
+        Thread.Sleep(250)
+        IsRaised = False
+    End Sub
+
+#End Region
+
+#Region "Construtors"
+
+    Sub New()
+        MyBase.New()
+        SetDefaultControlStyles()
+        CustomizeLayout()
+    End Sub
+
+    Private Sub SetDefaultControlStyles()
+        'set control styles - define the way this control is gonna behave
+        Me.SetStyle(ControlStyles.DoubleBuffer, True)
+        Me.SetStyle(ControlStyles.AllPaintingInWmPaint, False)
+        Me.SetStyle(ControlStyles.ResizeRedraw, True)
+        Me.SetStyle(ControlStyles.UserPaint, True)
+        Me.SetStyle(ControlStyles.SupportsTransparentBackColor, True)
+    End Sub
+
+    Private Sub CustomizeLayout()
+        Me.SuspendLayout()
+
+        'Setting default properties
+        BackColor = SystemColors.Control
+        BorderColor = BackColor
+        HoverColor = Color.SkyBlue
+        StoredBackcolor = BackColor
+        StoredForecolor = ForeColor
+        StoredIsMouseActive = IsMouseActive
+        DisabledMode = DisabledModes.ForecolorOnly
+        BorderStyle = ButtonBorderStyle.Solid
+        BorderSize = 5
+        ' The pressed border is fixed at 1, independent of BorderSize.
+        RaisedBorderSize = 1
+        SelectedBorderSize = Int(BorderSize / 2)
+
+        IsRaised = False
+        IsSelected = False
+        LightColor = ControlPaint.Light(BorderColor, 0.4)
+        DarkColor = ControlPaint.Dark(BorderColor, 0.1)
+
+        Me.ResumeLayout(False)
+
+        If Me.DesignMode Then Me.Invalidate()
+
+    End Sub
+
+    Sub Enable()
+        ForeColor = StoredForecolor
+        BackColor = StoredBackcolor
+        ' Enabled turns True before IsMouseActive is restored, so the setter records the value
+        ' again as StoredIsMouseActive.
+        Me.Enabled = True
+        IsMouseActive = StoredIsMouseActive
+    End Sub
+
+    ''' <summary>
+    ''' Colours are set before Enabled turns False. ForecolorOnly and None also put back
+    ''' StoredBackcolor, which drops a hover colour left from the pointer.
+    ''' </summary>
+    Sub Disable()
+        Select Case DisabledMode
+            Case DisabledModes.BackcolorOnly
+                BackColor = GrayedBackcolor
+                ForeColor = StoredForecolor
+            Case DisabledModes.ForecolorOnly
+                BackColor = StoredBackcolor
+                ForeColor = GrayedForecolor
+            Case DisabledModes.Full
+                BackColor = GrayedBackcolor
+                ForeColor = GrayedForecolor
+            Case DisabledModes.None
+                BackColor = StoredBackcolor
+                ForeColor = StoredForecolor
+        End Select
+        ' Enabled turns False first, so setting IsMouseActive to False leaves StoredIsMouseActive
+        ' untouched.
+        Me.Enabled = False
+        IsMouseActive = False
+    End Sub
+
+#End Region
+
+#Region "Drawing"
+
+    Protected Sub Draw3DBorder()
+        Dim ClientArea As Rectangle = Me.ClientRectangle
+        ' A zero width or height is widened to 1, so the border is always drawn on a non-empty
+        ' rectangle.
+        If Me.ClientRectangle.Width = 0 Then ClientArea.Width = ClientArea.Width + 1
+        If Me.ClientRectangle.Height = 0 Then ClientArea.Height = ClientArea.Height + 1
+        Dim g As Graphics = Graphics.FromHwnd(Me.Handle)
+        Dim p As New PaintEventArgs(g, ClientArea)
+
+        ' The pressed flash takes priority over the selected width.
+        If IsRaised = False Then
+            If IsSelected = False Then
+                ControlPaint.DrawBorder(p.Graphics, p.ClipRectangle, Me.LightColor, Me.BorderSize, Me.BorderStyle _
+                                        , Me.LightColor, Me.BorderSize, Me.BorderStyle _
+                                        , Me.DarkColor, Me.BorderSize, Me.BorderStyle _
+                                        , Me.DarkColor, Me.BorderSize, Me.BorderStyle)
+            Else
+                ControlPaint.DrawBorder(p.Graphics, p.ClipRectangle, Me.LightColor, Me.SelectedBorderSize, Me.BorderStyle _
+                                        , Me.LightColor, Me.SelectedBorderSize, Me.BorderStyle _
+                                        , Me.DarkColor, Me.SelectedBorderSize, Me.BorderStyle _
+                                        , Me.DarkColor, Me.SelectedBorderSize, Me.BorderStyle)
+            End If
+
+        Else
+            ControlPaint.DrawBorder(p.Graphics, p.ClipRectangle, Me.LightColor, Me.RaisedBorderSize, Me.BorderStyle _
+                                    , Me.LightColor, Me.RaisedBorderSize, Me.BorderStyle _
+                                    , Me.DarkColor, Me.RaisedBorderSize, Me.BorderStyle _
+                                    , Me.DarkColor, Me.RaisedBorderSize, Me.BorderStyle)
+        End If
+        g.Dispose()
+        p.Dispose()
+    End Sub
+
+    Protected Sub DrawString()
+        Dim g As Graphics = Graphics.FromHwnd(Me.Handle)
+        Dim MeasuredString As SizeF = g.MeasureString(Me.Text, Me.Font)
+        ' Centred on the measured size, e.g. a width of 100 with text 40 wide puts X at 30. Text
+        ' wider than the control gives a negative X.
+        Dim X As Integer = (Me.Width - MeasuredString.Width) \ 2
+        Dim Y As Integer = (Me.Height - MeasuredString.Height) \ 2
+        Dim br As New SolidBrush(ForeColor)
+        g.DrawString(Me.Text, Me.Font, br, X, Y)
+        br.Dispose()
+        g.Dispose()
+    End Sub
+#End Region
+
+End Class
