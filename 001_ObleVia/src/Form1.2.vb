@@ -25,6 +25,7 @@ Public Class Form1
         Else
             Try
                 Me.Text = "MELVIFEN-BH-Editor-V" & programmversion.Replace(".0.", "")
+                bh = New BhClass
                 bh.getfifapfad()
                 fifapfadlabel.Text = bh.fifapfad
                 'Update
@@ -42,6 +43,9 @@ Public Class Form1
         End If
     End Sub
     '--------------------------------------Funktionen--------------------------------------------
+    Public Function getProgressBarMain() As ProgressBar
+        Return ProgressBar
+    End Function
     Public Sub updatemethode()
         Try
             Dim pfad As String = inetReadFile("http://update.example/" & debugname & "/updater.txt")
