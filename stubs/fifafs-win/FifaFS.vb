@@ -1,0 +1,220 @@
+' Stand-in for fifafs-win, the EA game-archive tool that belriLia's FifaFSWorker starts for every .big/.bh
+' operation. It does the commands FifaFSWorker passes:
+'   -l <big> <list.txt>        list the entries, one a line: name (with "/"), size and offset, separated by ";"
+'   -makebh <big>              write the .bh index beside the archive, every entry switched on
+'   -e <big> <entry> <out>     copy the entry's stored bytes into <out>, making its folder
+'   -delfrombh <big> <entry>   switch the entry off (hash 0) in the .bh beside the archive
+'   -del <big> <entry>         drop the entry from the archive's directory; the other entries keep their offsets
+'   -decompress <file>         unpack a RefPack (QFS) file, one starting with 10 FB, in place; others stay as they are
+' The .big and .bh layouts and the name hash are those that 001_ObleVia's BhClass reads and writes (BigEinlesen,
+' BHUeberpruefen, rwBh, file_name_hashwert). Entry names are matched ignoring case.
+' Exit code 0 on success, 1 on failure.
+Module FifaFS
+
+    Class Entry
+        Public Offset, Size, UncSize As Integer
+        Public Hash As ULong
+        Public Name As String = ""
+    End Class
+
+    Function Main(args() As String) As Integer
+        Try
+            Select Case args(0).ToLower
+                Case "-l"
+                    File.WriteAllLines(args(2), ReadBig(args(1)).Select(Function(e) e.Name & ";" & e.Size & ";" & e.Offset))
+                Case "-makebh"
+                    WriteBh(BhOf(args(1)), ReadBig(args(1)))
+                Case "-e"
+                    Dim e As Entry = FindEntry(ReadBig(args(1)), args(2))
+                    Dim folder As String = Path.GetDirectoryName(args(3))
+                    If folder <> "" Then Directory.CreateDirectory(folder)
+                    Using r As New BinaryReader(File.OpenRead(args(1)))
+                        r.BaseStream.Position = e.Offset
+                        File.WriteAllBytes(args(3), r.ReadBytes(e.Size))
+                    End Using
+                Case "-delfrombh"
+                    Dim hash As ULong = FindEntry(ReadBig(args(1)), args(2)).Hash
+                    Dim rows As List(Of Entry) = ReadBh(BhOf(args(1)))
+                    rows.Where(Function(r) r.Hash = hash).ToList.ForEach(Sub(r) r.Hash = 0)
+                    WriteBh(BhOf(args(1)), rows)
+                Case "-del"
+                    Dim headerEnd As Long
+                    Dim entries As List(Of Entry) = ReadBig(args(1), headerEnd)
+                    entries.Remove(FindEntry(entries, args(2)))
+                    Using w As New BinaryWriter(New FileStream(args(1), FileMode.Open, FileAccess.ReadWrite))
+                        w.BaseStream.Position = 8
+                        w.Write(BE(entries.Count))
+                        w.BaseStream.Position = 16
+                        For Each e As Entry In entries
+                            w.Write(BE(e.Offset))
+                            w.Write(BE(e.Size))
+                            w.Write(e.Name.Select(Function(c) CByte(AscW(c))).ToArray)
+                            w.Write(CByte(0))
+                        Next
+                        w.Write(New Byte(CInt(headerEnd - w.BaseStream.Position) - 1) {})
+                    End Using
+                Case "-decompress"
+                    Dim data() As Byte = File.ReadAllBytes(args(1))
+                    If data.Length >= 5 AndAlso (data(0) And &H7E) = &H10 AndAlso data(1) = &HFB Then
+                        File.WriteAllBytes(args(1), Unpack(data))
+                    End If
+                Case Else
+                    Throw New ArgumentException("unknown command " & args(0))
+            End Select
+            Return 0
+        Catch ex As Exception
+            Console.Error.WriteLine("fifafs-win: " & ex.Message)
+            Return 1
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The .bh beside the archive: "x\data3.big" gives "x\data3.bh".
+    ''' </summary>
+    Function BhOf(big As String) As String
+        Return Path.ChangeExtension(big, ".bh")
+    End Function
+
+    Function FindEntry(entries As List(Of Entry), name As String) As Entry
+        Dim found As Entry = entries.FirstOrDefault(Function(e) String.Equals(e.Name, name, StringComparison.OrdinalIgnoreCase))
+        If found Is Nothing Then Throw New ArgumentException("no entry " & name)
+        Return found
+    End Function
+
+    ''' <summary>
+    ''' Header as BhClass.BigEinlesen reads it: 8 bytes (magic, size), count and header size big-endian, then per
+    ''' entry offset and size big-endian and the name ending in a 0 byte. UncSize is the 24-bit size after 10 FB.
+    ''' </summary>
+    Function ReadBig(big As String, Optional ByRef headerEnd As Long = 0) As List(Of Entry)
+        Dim entries As New List(Of Entry)
+        Using r As New BinaryReader(File.OpenRead(big))
+            r.ReadInt64()
+            Dim count As Integer = BE(r.ReadInt32())
+            r.ReadInt32()
+            For i As Integer = 1 To count
+                Dim e As New Entry With {.Offset = BE(r.ReadInt32()), .Size = BE(r.ReadInt32())}
+                Dim b As Byte = r.ReadByte()
+                Do While b <> 0
+                    e.Name &= ChrW(b)
+                    b = r.ReadByte()
+                Loop
+                e.Hash = NameHash(e.Name)
+                entries.Add(e)
+            Next
+            headerEnd = r.BaseStream.Position
+            For Each e As Entry In entries
+                r.BaseStream.Position = e.Offset
+                Dim head() As Byte = r.ReadBytes(5)
+                If head.Length = 5 AndAlso head(0) = &H10 AndAlso head(1) = &HFB Then e.UncSize = head(2) * 65536 + head(3) * 256 + head(4)
+            Next
+        End Using
+        Return entries
+    End Function
+
+    ''' <summary>
+    ''' Layout as BhClass.BHUeberpruefen reads it: "ViV4", length, count and length big-endian, then per entry
+    ''' offset, size, uncompressed size and the 8-byte name hash, all big-endian.
+    ''' </summary>
+    Function ReadBh(bh As String) As List(Of Entry)
+        Using r As New BinaryReader(File.OpenRead(bh))
+            r.ReadInt64()
+            Dim count As Integer = BE(r.ReadInt32())
+            r.ReadInt32()
+            Return Enumerable.Range(0, count).Select(Function(i) New Entry With {.Offset = BE(r.ReadInt32()), .Size = BE(r.ReadInt32()), .UncSize = BE(r.ReadInt32()), .Hash = BE64(r.ReadUInt64())}).ToList
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Writes the .bh as BhClass.rwBh does: the first length little-endian, the second big-endian.
+    ''' </summary>
+    Sub WriteBh(bh As String, entries As List(Of Entry))
+        Dim length As Integer = 16 + 20 * entries.Count
+        Using w As New BinaryWriter(File.Create(bh))
+            w.Write(Encoding.ASCII.GetBytes("ViV4"))
+            w.Write(length)
+            w.Write(BE(entries.Count))
+            w.Write(BE(length))
+            For Each e As Entry In entries
+                w.Write(BE(e.Offset))
+                w.Write(BE(e.Size))
+                w.Write(BE(e.UncSize))
+                w.Write(BE64(e.Hash))
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The name hash of BhClass.file_name_hashwert (h = h * 33 + character code from 5381), wrapping at 64 bits.
+    ''' </summary>
+    Function NameHash(name As String) As ULong
+        Dim h As ULong = 5381
+        For Each c As Char In name
+            h = h + h * 32UL + CULng(Asc(c))
+        Next
+        Return h
+    End Function
+
+    Function BE(v As Integer) As Integer
+        Dim b() As Byte = BitConverter.GetBytes(v)
+        Array.Reverse(b)
+        Return BitConverter.ToInt32(b, 0)
+    End Function
+
+    Function BE64(v As ULong) As ULong
+        Dim b() As Byte = BitConverter.GetBytes(v)
+        Array.Reverse(b)
+        Return BitConverter.ToUInt64(b, 0)
+    End Function
+
+    ''' <summary>
+    ''' RefPack: flags byte (80 = 4-byte sizes, 01 = a compressed size follows), FB, the unpacked size, then
+    ''' commands, each copying some literal bytes and then some bytes from earlier output, until FC-FF.
+    ''' </summary>
+    Function Unpack(d() As Byte) As Byte()
+        Dim n As Integer = If((d(0) And &H80) <> 0, 4, 3)
+        Dim p As Integer = If((d(0) And 1) <> 0, 2 + n, 2)
+        Dim size As Integer = 0
+        For i As Integer = 1 To n
+            size = size * 256 + d(p)
+            p += 1
+        Next
+        Dim o(size - 1) As Byte
+        Dim q As Integer = 0
+        Do While p < d.Length
+            Dim b0 As Integer = d(p)
+            Dim plain As Integer, copy As Integer = 0, dist As Integer = 0
+            If b0 < &H80 Then
+                plain = b0 And 3
+                copy = ((b0 And &H1C) >> 2) + 3
+                dist = ((b0 And &H60) << 3) + d(p + 1) + 1
+                p += 2
+            ElseIf b0 < &HC0 Then
+                plain = d(p + 1) >> 6
+                copy = (b0 And &H3F) + 4
+                dist = ((d(p + 1) And &H3F) << 8) + d(p + 2) + 1
+                p += 3
+            ElseIf b0 < &HE0 Then
+                plain = b0 And 3
+                copy = ((b0 And &HC) << 6) + d(p + 3) + 5
+                dist = ((b0 And &H10) << 12) + (CInt(d(p + 1)) << 8) + d(p + 2) + 1
+                p += 4
+            ElseIf b0 < &HFC Then
+                plain = ((b0 And &H1F) << 2) + 4
+                p += 1
+            Else
+                plain = b0 And 3
+                p += 1
+            End If
+            Array.Copy(d, p, o, q, plain)
+            p += plain
+            q += plain
+            For i As Integer = 1 To copy
+                o(q) = o(q - dist)
+                q += 1
+            Next
+            If b0 >= &HFC Then Exit Do
+        Loop
+        Return o
+    End Function
+
+End Module
