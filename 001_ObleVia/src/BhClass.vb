@@ -499,7 +499,7 @@ Public Class BhClass
 
         For i As Integer = 0 To to_convert.Length - 1
             asciicode = Asc(chars(i))
-            uiHashStart = uiHashStart + (uiHashStart * 32) + asciicode
+            uiHashStart = uiHashStart + (uiHashStart * 32UL) + CULng(asciicode) 'ULong only: mixed with Integer it is Decimal, which throws past 64 bits instead of wrapping
         Next
 
         Return uiHashStart
@@ -518,7 +518,7 @@ Public Class BhClass
         Try
             Dim file As FileInfo
             For Each file In DirectoryToSearch.GetFiles
-                filelist.Add((file.DirectoryName.Replace(basispfad, "") & "\" & file.Name).Substring(1).Replace("\", "/").ToLower())
+                filelist.Add((file.DirectoryName.Replace(New DirectoryInfo(basispfad).FullName, "") & "\" & file.Name).Substring(1).Replace("\", "/").ToLower())
             Next
             Dim subDir As DirectoryInfo
             For Each subDir In DirectoryToSearch.GetDirectories

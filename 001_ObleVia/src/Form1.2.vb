@@ -75,6 +75,7 @@ Public Class Form1
         Try
             Dim wr       As WebRequest = WebRequest.Create(sURL)
             wr.Method = "POST"
+            wr.ContentLength = 0 'Mono sends a POST without a length otherwise; servers answer 411
             Dim hResponse As WebResponse = wr.GetResponse()
             Dim sr       As New StreamReader(hResponse.GetResponseStream(), System.Text.Encoding.Default)
             Dim data     As String = sr.ReadToEnd()
@@ -312,11 +313,11 @@ Public Class Form1
         Dim status() As String
         For Variable_1 = 0 To aufteilung.Length - 1
             status = Split(aufteilung(Variable_1), "; ")
-            If status(1) = "Unchecked" Then Liste.Items.Add(status(0), False)
+            If status(1) = "Checked" Then Liste.Items.Add(status(0), True)
         Next
         For Variable_1 = 0 To aufteilung.Length - 1
             status = Split(aufteilung(Variable_1), "; ")
-            If status(1) = "Checked" Then Liste.Items.Add(status(0), True)
+            If status(1) = "Unchecked" Then Liste.Items.Add(status(0), False)
         Next
 
         Liste.Visible = True
