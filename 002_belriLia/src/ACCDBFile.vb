@@ -29,29 +29,24 @@ Public Class ACCDBFile
 		Try
 			FullName = Path & "\" & FileName
 			If File.Exists(FullName) = False Then Return False
-			Dim Provider As String = New String("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & FullName & ";Persist Security Info=False;")
-			Dim Bando As New OleDbConnection(Provider)
-			Bando.Open() ' Opening of the database connection
+			' The ACE OLE DB provider exists only on Windows: mdbtools reads the file here (AceProvider).
 			' Create a table containing the table names 
-			NamesTable = Bando.GetOleDbSchemaTable(OleDb.OleDbSchemaGuid.Tables, Nothing)
+			NamesTable = AceProvider.AccessTableNames(FullName)
 			If NamesTable IsNot Nothing OrElse NamesTable.Rows.Count > 0 Then
 				' The following actions are successively carried out for each table: 
 				For Indice As Integer = 0 To NamesTable.Rows.Count - 1
 					Dim TableName As String = NamesTable.Rows(Indice).Item("table_name").ToString
 					'Extract data from a table member (it is the following 
 					'program structure that reads out the data from the table)
-					Dim Sql As String = "SELECT * FROM [" & TableName & "]"
-					Dim olecmd As New OleDbDataAdapter(Sql, Bando)
 					' A table that cannot be read is skipped, so Dataset may hold only some tables
 					' while Load still returns True.
 					Try
 						' Place the data in a DataSet
-						olecmd.Fill(Dataset, TableName) ' The 2nd parameter is the (internal) tablename  
+						Dataset.Merge(AceProvider.ReadAccessTable(FullName, TableName))
 					Catch ex As Exception
 					End Try
 				Next
 			End If
-			Bando.Close() ' Closing the database connection 
 
 		Catch ex As Exception
 			Return False

@@ -9,13 +9,9 @@ Public Class INIFile
 
 	Private Event KeyReadErrorDetected()
 
-	Private Declare Auto Function WritePrivateProfileString Lib "kernel32" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
-
-	Private Declare Auto Function GetPrivateProfileString Lib "kernel32" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As StringBuilder, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
-
 	''' <summary>
 	''' Adds ".ini" when the name has no dot, and prefixes the startup folder when it has no drive
-	''' part: "config" becomes StartupPath\config.ini.
+	''' part and is not rooted: "config" becomes StartupPath\config.ini.
 	''' </summary>
 	Public Property FileName() As String
 		Get
@@ -26,7 +22,7 @@ Public Class INIFile
 			If InStr(_FileName, ".") = 0 Then
 				_FileName = _FileName + ".ini"
 			End If
-			If InStr(_FileName, ":\") = 0 Then
+			If InStr(_FileName, ":\") = 0 And Not IO.Path.IsPathRooted(_FileName) Then
 				_FileName = Application.StartupPath & "\" & _FileName
 			End If
 		End Set

@@ -35,26 +35,20 @@ Public Class XLSXFile
                 Return False
             End If
 
-            Dim stConnetionstring As New String("Provider=Microsoft.ACE.OLEDB.12.0;Data Source='" & Me.FullName & "';Extended Properties='Excel 12.0'")
-            Dim stConnection As New OleDbConnection(stConnetionstring)
+            ' The ACE OLE DB provider exists only on Windows: ExcelDataReader reads the sheets here
+            ' (AceProvider), the first row of each giving the column names.
+            Dim dsSheets As DataSet = AceProvider.ReadWorkbook(Me.FullName)
 
-            stConnection.Open()
             ' Each Tables schema row names one sheet.
-            NamesTable = stConnection.GetOleDbSchemaTable(System.Data.OleDb.OleDbSchemaGuid.Tables, Nothing)
+            NamesTable = AceProvider.SchemaTable(dsSheets)
 
             If Not NamesTable Is Nothing OrElse NamesTable.Rows.Count > 0 Then
                 For i As Integer = 0 To NamesTable.Rows.Count - 1
                     Dim SheetName As String = NamesTable.Rows(i)("table_name").ToString()
-                    ' Brackets keep sheet names with spaces or '$' valid as table names.
-                    Dim command As String = "SELECT * FROM [" + SheetName + "]"
-                    Dim da As New OleDbDataAdapter(command, stConnection)
                     ' Each sheet fills a DataSet table of the same name.
-                    da.Fill(Me.DataSet, SheetName)
+                    Me.DataSet.Merge(dsSheets.Tables(SheetName))
                 Next
             End If
-
-            stConnection.Close()
-            stConnection.Dispose()
         Catch ex As Exception
             Return False
         End Try

@@ -282,7 +282,7 @@ Partial Public Class i68FifaForm
                 End If
                 Me.Cursor = Cursors.Default
 
-            Case FormStatusModes.Running
+            Case FormStatusModes.Working
                 FileName.KeyName = "Working"
                 ErrorString = FileName.ReadKey
                 If ErrorString <> "" Then
@@ -414,7 +414,7 @@ Partial Public Class i68FifaForm
 
     ''' <summary>
     ''' Double-click exits in two cases: in Waiting it asks with message 11 and No cancels; in
-    ''' Running it flags the interruption and exits without asking. Any other status ignores the
+    ''' Working it flags the interruption and exits without asking. Any other status ignores the
     ''' click.
     ''' </summary>
     Private Sub FifaForm_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DoubleClick
@@ -426,7 +426,7 @@ Partial Public Class i68FifaForm
                     Exit Sub
                 End If
 
-            Case FormStatusModes.Running
+            Case FormStatusModes.Working
                 isWorkInterrupted = True
 
             Case Else
@@ -499,10 +499,10 @@ Partial Public Class i68FifaForm
         ' Both End and Escape act as the quit key.
         If e.KeyCode = Keys.End Or e.KeyCode = Keys.Escape Then
 
-            ' This differs from double-click: in Running, keys only flag an interruption after
+            ' This differs from double-click: in Working, keys only flag an interruption after
             ' a Yes and never exit. In Waiting they exit without asking.
             Select Case Me.CurrentStatus
-                Case FormStatusModes.Running
+                Case FormStatusModes.Working
                     If Manager.ShowAlertMessage(11, "") = DialogResult.Yes Then
                         isWorkInterrupted = True
                     End If
@@ -674,7 +674,7 @@ Partial Public Class i68FifaForm
                 ' The folder is accepted only if it contains game\data0.big. The lowercased
                 ' copy is used for this check only, and GamePath keeps the path as selected.
                 If System.IO.File.Exists(tmpString) Then
-                    Dim tmpNumberArray() As Integer = FindNumbersintheString(tmpDialog.SelectedPath)
+                    Dim tmpNumberArray() As Integer = FindNumbersintheString(tmpDialog.SelectedPath).ToArray
                     Dim tmpNumber As Integer = tmpNumberArray(0)
                     ' Only a first number of 11 or 12 in the selected path is taken as the
                     ' game version. For example, 14 falls back to GameVersionFor.

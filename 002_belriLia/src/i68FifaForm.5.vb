@@ -290,7 +290,7 @@ Partial Public Class i68FifaForm
 
                 ' After the loose file is installed, its entry is removed from every game archive
                 ' that holds it, so the loose copy takes effect.
-                Dim FoundedFiles As List(Of FifaEntryFile) = Manager.FindFifaEAFiles(PF.RelativeName)
+                Dim FoundedFiles As List(Of PatchFile) = Manager.FindFifaEAFiles(PF.RelativeName)
 
                 For indexed As Integer = 0 To FoundedFiles.Count - 1
                     Dim fn As String = FoundedFiles(indexed).BigName
@@ -587,7 +587,7 @@ Partial Public Class i68FifaForm
 
             Dim curGmV As i68GameManager.GameVersions = Manager.GameVersionOn
 
-            i68GameManager.RinaldoEnvironment = New FifaLibrary.FifaEnvironment
+            i68GameManager.SelterelEnvironment = New FifaLibrary.FifaEnvironment
             ' A Nothing result means the archive table could not be built, and the application
             ' exits.
             i68GameManager.Fat = FifaLibrary.FifaFat.Create(i68GameManager.GamePath)

@@ -30,7 +30,7 @@ Partial Public Class i68FifaForm
 
                     Select Case MessageCode
                         Case 1
-                            Style = i68MsgBox.DialogStyle.YesNoError
+                            Style = i68MsgBox.DialogStyle.ExceptionYN
                             ' Any language other than Ita gets the English text. A new
                             ' ApplicationLanguages value therefore shows English in every Case
                             ' until it gets its own branch.
@@ -50,11 +50,11 @@ Partial Public Class i68FifaForm
                                 Text = Message
                             End If
 
-                        ' Codes 2, 4 and 5 share the WarningQuestion style even though their text
-                        ' says the application cannot run. The returned DialogResult is all the
-                        ' caller has to act on.
+                        ' Codes 2, 4 and 5 share the one-button Alert style: their text says the
+                        ' application cannot run, so there is nothing to answer, and the callers do
+                        ' not read the returned DialogResult.
                         Case 2
-                            Style = i68MsgBox.DialogStyle.WarningQuestion
+                            Style = i68MsgBox.DialogStyle.Alert
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Gioco non trovato!"
                                 Message = "L'eseguibile di Fifa non è stato individuato:"
@@ -71,7 +71,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 3
-                            Style = i68MsgBox.DialogStyle.WarningOk
+                            Style = i68MsgBox.DialogStyle.Alert
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Gioco non trovato!"
                                 Message = "Nessuna versione compatibile di Fifa"
@@ -89,7 +89,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 4
-                            Style = i68MsgBox.DialogStyle.WarningQuestion
+                            Style = i68MsgBox.DialogStyle.Alert
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Versione del gioco non supportata!"
                                 Message = "Purtroppo questa applicazione supporta solo"
@@ -105,7 +105,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 5
-                            Style = i68MsgBox.DialogStyle.WarningQuestion
+                            Style = i68MsgBox.DialogStyle.Alert
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Versione del gioco non supportata!"
                                 Message = "Purtroppo questa applicazione supporta"
@@ -126,7 +126,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 6
-                            Style = i68MsgBox.DialogStyle.WarningOk
+                            Style = i68MsgBox.DialogStyle.Alert
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Gioco non trovato!"
                                 Message = "La cartella individuata nel registro"
@@ -144,7 +144,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 11
-                            Style = i68MsgBox.DialogStyle.YesNoError
+                            Style = i68MsgBox.DialogStyle.ExceptionYN
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Errore nel caricamento!"
                                 Message = "Il file di inizializzazione non è stato trovato:"
@@ -165,7 +165,7 @@ Partial Public Class i68FifaForm
                             ' Code 12 shares its title and first line with code 11 but uses a
                             ' different dialog style. The style alone separates the two cases when
                             ' they are shown.
-                            Style = i68MsgBox.DialogStyle.InformationCancelQuestion
+                            Style = i68MsgBox.DialogStyle.QuestionYNC
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Errore nel caricamento!"
                                 Message = "Il file di inizializzazione non è stato trovato:"
@@ -183,7 +183,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 111
-                            Style = i68MsgBox.DialogStyle.WarningOk
+                            Style = i68MsgBox.DialogStyle.Alert
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Errore nell'inizializzazione!"
                                 Message = "L'applicazione non può creare le cartelle di"
@@ -202,7 +202,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 112
-                            Style = i68MsgBox.DialogStyle.WarningOk
+                            Style = i68MsgBox.DialogStyle.Alert
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Errore nell'inizializzazione!"
                                 Message = "L'applicazione non può accedere alla cartella di"
@@ -219,7 +219,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 113
-                            Style = i68MsgBox.DialogStyle.WarningYesNo
+                            Style = i68MsgBox.DialogStyle.ConflictYN
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Errore nell'inizializzazione!"
                                 Message = "Il percorso del gioco non è accessibile:"
@@ -236,7 +236,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 114
-                            Style = i68MsgBox.DialogStyle.WarningYesNo
+                            Style = i68MsgBox.DialogStyle.ConflictYN
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Errore nell'inizializzazione!"
                                 Message = "L'applicazione non riesce ad accedere"
@@ -254,7 +254,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 115
-                            Style = i68MsgBox.DialogStyle.WarningOk
+                            Style = i68MsgBox.DialogStyle.Alert
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Errore nell'inizializzazione!"
                                 Message = "L'applicazione non riesce ad eseguire"
@@ -272,7 +272,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 121
-                            Style = i68MsgBox.DialogStyle.WarningYesNo
+                            Style = i68MsgBox.DialogStyle.ConflictYN
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Errore nell'inizializzazione!"
                                 Message = "L'applicazione non riesce ad accedere"
@@ -292,7 +292,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 126
-                            Style = i68MsgBox.DialogStyle.WarningYesNo
+                            Style = i68MsgBox.DialogStyle.ConflictYN
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Errore nell'inizializzazione!"
                                 Message = "Non è stato possibile creare la cartella database"
@@ -311,7 +311,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 127
-                            Style = i68MsgBox.DialogStyle.WarningYesNo
+                            Style = i68MsgBox.DialogStyle.ConflictYN
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Errore nell'inizializzazione!"
                                 Message = "Non è stato possibile estrarre il file"
@@ -333,7 +333,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 128
-                            Style = i68MsgBox.DialogStyle.WarningYesNo
+                            Style = i68MsgBox.DialogStyle.ConflictYN
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Errore nell'inizializzazione!"
                                 Message = "Non è stato possibile copiare il file"
@@ -352,7 +352,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 131
-                            Style = i68MsgBox.DialogStyle.WarningOk
+                            Style = i68MsgBox.DialogStyle.Alert
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Errore nell'inizializzazione!"
                                 Message = "L'applicazione non ha trovato la versione "
@@ -373,7 +373,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 132
-                            Style = i68MsgBox.DialogStyle.WarningOk
+                            Style = i68MsgBox.DialogStyle.Alert
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Errore nell'inizializzazione!"
                                 Message = "Photoshop non ha trovato il file delle azioni"
@@ -391,7 +391,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 133
-                            Style = i68MsgBox.DialogStyle.WarningOk
+                            Style = i68MsgBox.DialogStyle.Alert
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Errore nell'inizializzazione!"
                                 Message = "Non è stato trovato il percorso utente di "
@@ -418,7 +418,7 @@ Partial Public Class i68FifaForm
                     Select Case MessageCode
 
                         Case 201
-                            Style = i68MsgBox.DialogStyle.WarningYesNo
+                            Style = i68MsgBox.DialogStyle.ConflictYN
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Impossibile accedere al file!"
                                 ' Codes 201 and 202 share this first line built around Info. Only
@@ -438,7 +438,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 202
-                            Style = i68MsgBox.DialogStyle.WarningYesNo
+                            Style = i68MsgBox.DialogStyle.ConflictYN
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "File indice incompatibile!"
                                 Message = "Non è stato possibile modificare " & Me.Info & "."
@@ -456,7 +456,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 251
-                            Style = i68MsgBox.DialogStyle.WarningOk
+                            Style = i68MsgBox.DialogStyle.Alert
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Errore nella procedura di backup!"
                                 Message = "Non è stato possibile effettuare"
@@ -472,7 +472,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 252
-                            Style = i68MsgBox.DialogStyle.WarningOk
+                            Style = i68MsgBox.DialogStyle.Alert
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Errore nella procedura di backup!"
                                 Message = "Non è stato possibile effettuare"
@@ -497,7 +497,7 @@ Partial Public Class i68FifaForm
                     Select Case MessageCode
 
                         Case 551
-                            Style = i68MsgBox.DialogStyle.ErrorOk
+                            Style = i68MsgBox.DialogStyle.Exception
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Nessun file da installare!"
                                 Message = "Non è stato individuato alcun file"
@@ -511,7 +511,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 552
-                            Style = i68MsgBox.DialogStyle.WarningQuestion
+                            Style = i68MsgBox.DialogStyle.Alert
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Pacchetto di distribuzione corrotto!"
                                 Message = "Non è stato individuato alcun file"
@@ -525,7 +525,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 554
-                            Style = i68MsgBox.DialogStyle.WarningQuestion
+                            Style = i68MsgBox.DialogStyle.Alert
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Errore dell'applicazione."
                                 Message = "Il programma non riesce a completare"
@@ -543,7 +543,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 561
-                            Style = i68MsgBox.DialogStyle.WarningOk
+                            Style = i68MsgBox.DialogStyle.Alert
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Formato del file non compatibile"
                                 Message = "Il programma non riesce ad elaborare"
@@ -566,7 +566,7 @@ Partial Public Class i68FifaForm
                     Select Case MessageCode
 
                         Case 621
-                            Style = i68MsgBox.DialogStyle.ErrorOk
+                            Style = i68MsgBox.DialogStyle.Exception
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Scelta non congruente!"
                                 Message = "La posizione selezionata non è utilizzabile nella"
@@ -586,7 +586,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 622
-                            Style = i68MsgBox.DialogStyle.ErrorOk
+                            Style = i68MsgBox.DialogStyle.Exception
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Scelta non congruente!"
                                 Message = "Non è stato possibile individuare "
@@ -604,7 +604,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 631
-                            Style = i68MsgBox.DialogStyle.ErrorOk
+                            Style = i68MsgBox.DialogStyle.Exception
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Operazione non eseguita!"
                                 Message = "Il trasferimento non può aver luogo"
@@ -625,7 +625,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 632
-                            Style = i68MsgBox.DialogStyle.ErrorOk
+                            Style = i68MsgBox.DialogStyle.Exception
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Operazione non eseguita!"
                                 Message = "Il trasferimento non può aver luogo"
@@ -643,7 +643,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 633
-                            Style = i68MsgBox.DialogStyle.ErrorOk
+                            Style = i68MsgBox.DialogStyle.Exception
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Operazione non eseguita!"
                                 Message = "Il trasferimento non può aver luogo"

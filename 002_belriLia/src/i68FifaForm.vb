@@ -223,19 +223,6 @@ Partial Public Class i68FifaForm
 #End Region
 
 #Region "Properties"
-    Public Property CanCloseProgram As Boolean
-    Public Property FadeOutWhenClosing As Boolean
-    Public Property HasIniFile As Boolean
-    Public Property IsDragEnabled As Boolean
-    Public Property IsDatabaseChanged As Boolean
-    Public Property LanguagesCount As Integer
-    Public Property RequiresDatabase As Boolean
-    Public Property RequiresFreeImage As Boolean
-    Public Property RequiresIard68Data As Boolean
-    Public Property RequiresPhotoshop As Boolean
-    Public Property RequiresRinaldo As Boolean
-    Public Property RequiresSlimDX As Boolean
-    Public Property CurrentJob As Integer
 
 #End Region
 

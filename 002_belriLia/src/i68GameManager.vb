@@ -19,6 +19,9 @@ Public Class i68GameManager
         Fifa10 = 10
         Fifa09 = 9
         Fifa08 = 8
+        Fifa06 = 6
+        BEFORE_FIFA_06 = 5
+        Undefined = 0
     End Enum
 #End Region
 #Region " Properties "

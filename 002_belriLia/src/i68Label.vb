@@ -69,6 +69,8 @@ Public Class i68Label
         End Get
         Set(ByVal value As ContentAlignment)
             _TextAlign = value
+            ' Mono's Label constructor sets TextAlign before this class's fields are made.
+            If _TextAlignFormat Is Nothing Then Return
 
             ' Map the nine ContentAlignment values onto the horizontal and vertical StringFormat
             ' alignment used by OnPaint.

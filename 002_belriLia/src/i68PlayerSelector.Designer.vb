@@ -130,6 +130,8 @@ Partial Class i68PlayerSelector
         'playerbox
         '
         Me.playerbox.Font = New System.Drawing.Font("Verdana", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        ' Set, as Mono's ListBox asks an unset colour of its parents, and this control asks playerbox.
+        Me.playerbox.ForeColor = System.Drawing.SystemColors.WindowText
         Me.playerbox.FormattingEnabled = True
         Me.playerbox.ItemHeight = 14
         Me.playerbox.Location = New System.Drawing.Point(12, 29)

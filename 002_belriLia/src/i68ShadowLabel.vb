@@ -37,6 +37,8 @@ Public Class i68ShadowLabel
         End Get
         Set(ByVal value As ContentAlignment)
             _TextAlign = value
+            ' Mono's Label constructor sets TextAlign before this class's fields are made.
+            If TextAlignFormat Is Nothing Then Return
             SetAlignement()
             ' At run time the new alignment shows on the next repaint.
             If Me.DesignMode Then

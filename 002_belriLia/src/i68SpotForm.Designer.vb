@@ -1,5 +1,6 @@
 Imports System.Windows.Forms
 
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class i68SpotForm
     Inherits Form
 
