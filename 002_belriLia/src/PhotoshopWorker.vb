@@ -74,7 +74,8 @@ Public Class PhotoshopWorker
         appName = "SOFTWARE\\Classes\\Applications\\Photoshop.exe\\shell\\open\\command"
         ApplicationPath = i68Functions.ReadDefaultKeyValue(appName)
 
-        If ApplicationPath Is Nothing = False Then
+        ' ReadDefaultKeyValue gives "" for a missing key, which then falls to the folder search.
+        If ApplicationPath <> "" Then
             ' Drops the first character and the last 19. For a 60-character value, this keeps the
             ' 40 characters from index 1.
             ApplicationPath = ApplicationPath.Substring(1, ApplicationPath.Length - 20)
