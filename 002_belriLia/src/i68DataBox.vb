@@ -147,6 +147,7 @@ Partial Public Class i68DataBox
         grid.ForeColor = Color.DarkBlue
         ' Needs dset set and holding at least 20 tables; scroll bars stay off while the grid
         ' switches table.
+        grid.DataSource = dset
         grid.DataMember = dset.Tables(19).TableName
         grid.ScrollBars = ScrollBars.Both
     End Sub

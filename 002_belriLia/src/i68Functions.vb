@@ -12,12 +12,6 @@ Imports Microsoft.VisualBasic.FileIO
 Imports Microsoft.Win32
 
 Public Module i68Functions
-    Private Declare Function SetParent Lib "user32" (ByVal hWndChild As IntPtr, ByVal hWndNewParent As IntPtr) As Int32
-    Private Declare Function MoveWindow Lib "user32" (ByVal hwnd As Int32, ByVal x As Int32, ByVal y As Int32, ByVal nWidth As Int32, ByVal nHeight As Int32, ByVal bRepaint As Int32) As Int32
-    ''' <summary>
-    ''' Bound to GetWindowRect, so GetWindow in this module calls that entry point.
-    ''' </summary>
-    Private Declare Function GetWindow Lib "user32" Alias "GetWindowRect" (ByVal hwnd As IntPtr, ByRef lpRect As Rectangle) As Int32
 
     'Font function to load font into system http://msdn.microsoft.com/en-us/library/ms533843(v=vs.85).aspx. Needed for the game 
 
@@ -267,7 +261,7 @@ Public Module i68Functions
         myPidHandle = myPid.MainWindowHandle
 
         MainWindowSize = New Rectangle
-        GetWindow(myPidHandle, MainWindowSize)
+        GetWindowRect(myPidHandle, MainWindowSize)
 
         DosSize = New Rectangle
         ' Shifts the console up by 8% and left by 0.5% of the host size, with 110% height. For an
@@ -901,7 +895,7 @@ Public Module i68Functions
         While stopSearch = False And x <= List.Items.Count - 1
             Dim current As String = List.Items.Item(x).ToString.ToLower
 
-            If StringtoSearch = current OrElse current.IndexOf(StringtoSearch) >= 0 Then
+            If other = current OrElse current.IndexOf(other) >= 0 Then
                 If Not found Then
                     found = True
                     Index = x

@@ -276,6 +276,7 @@ Public Class i68ShowForm
         Me.Size = Form.Size
         Me.Location = Form.Location
         If Not IsNothing(FileList) Then
+            CurrentFileName = Me.FileList(CurrentFileIndex).SourceName
             If Not Me.AnalyzeFile() Then Me.ExitForm()
         End If
         Me.ShowFile()

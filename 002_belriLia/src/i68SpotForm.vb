@@ -11,7 +11,7 @@ Public Class i68SpotForm
     Public colorRed As Color
     Public colorGreen As Color
 
-    Public LanguageReader As INIFile
+    Public LanguageReader As New INIFile
     Private isDragging As Boolean
     Private mouseX As Integer
     Private mouseY As Integer
@@ -138,8 +138,8 @@ Public Class i68SpotForm
             _CurrentStatus = value
 
             If Not DesignMode Then
-                ' The handler uses LanguageReader through With, so it must be assigned before
-                ' CurrentStatus is set at run time. When set from a worker thread, the handler
+                ' The handler reads its texts through LanguageReader, whose FileName a tool sets
+                ' to its language file. When set from a worker thread, the handler
                 ' runs on that thread.
                 RaiseEvent CurrentStatusChanged(Me, New EventArgs())
             End If

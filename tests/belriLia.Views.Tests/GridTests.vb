@@ -1,0 +1,70 @@
+Public Class GridTests
+
+    Private Shared Function Table(ByVal name As String) As DataTable
+        Dim t As New DataTable(name)
+        t.Columns.Add("teamid", GetType(Integer))
+        t.Columns.Add("overall", GetType(String))
+        t.Columns.Add("name", GetType(String))
+        t.Columns.Add("rating", GetType(String))
+        t.Columns.Add("active", GetType(String))
+        t.Rows.Add(1, "70", "Milan", "7.5", "1")
+        t.Rows.Add(2, "300", "Inter", "8", "0")
+        t.Rows.Add(3, "65", "Roma", "6", "1")
+        Return t
+    End Function
+
+    <Fact>
+    Public Sub DGViewCopiesCutsPastesAndDetectsTheDataRules()
+        OnUi(
+            Sub()
+                Dim ds As New DataSet
+                ds.Tables.Add(Table("teams"))
+                Dim grid As New i68DGView With {.AutoDetectDataRules = True, .Dock = DockStyle.Fill}
+                Dim form As Form = Host(grid)
+                grid.DataSource = ds
+                grid.DataMember = "teams"
+                Application.DoEvents()
+                Assert.Equal({"Int32", "Int16", "String", "Double", "Boolean"}, grid.ColumnsDataDescription.Take(5))
+
+                grid.ClearSelection()
+                grid.Rows(0).Cells(1).Selected = True
+                grid.Rows(0).Cells(2).Selected = True
+                grid.CopySelection()
+                Assert.Equal("70" & vbTab & "Milan", Clipboard.GetText().TrimEnd())
+                grid.CutSelection()
+                Assert.True(IsDBNull(ds.Tables(0).Rows(0)("name")) Or ds.Tables(0).Rows(0)("name").ToString = "")
+
+                grid.ClearSelection()
+                grid.CurrentCell = grid.Rows(1).Cells(1)
+                grid.PasteSelection()
+                Assert.Equal({"70", "Milan"}, {ds.Tables(0).Rows(1)(1), ds.Tables(0).Rows(1)(2)})
+                form.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DataBoxShowsItsTableAndDGViewNewShowsABoundTable()
+        OnUi(
+            Sub()
+                Dim ds As New DataSet
+                For i As Integer = 0 To 19
+                    ds.Tables.Add(Table("table" & i))
+                Next
+                Dim box As New i68DataBox With {.dset = ds}
+                Dim form As Form = Host(box)
+                box.ShowTable()
+                Dim grid As i68DGView = Part(Of i68DGView)(box, "grid")
+                Assert.Equal("table19", grid.DataMember)
+                Assert.Equal(5, grid.Columns.Count)
+                Assert.Equal("Inter", grid.Rows(1).Cells(2).Value)
+
+                Dim plain As New i68DGViewNew With {.DataSource = ds.Tables(0), .Dock = DockStyle.Bottom}
+                form.Controls.Add(plain)
+                Application.DoEvents()
+                Assert.Equal("Roma", plain.Rows(2).Cells(2).Value)
+                Assert.True(plain.ColumnHeadersDefaultCellStyle.Font.Bold)
+                form.Close()
+            End Sub)
+    End Sub
+
+End Class
