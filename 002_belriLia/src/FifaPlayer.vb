@@ -157,7 +157,7 @@ Public Class FifaPlayer
     Public Function UpdateJerseyNumber() As Boolean
         Try
             Dim LinkView As DataView
-            LinkView = New DataView(i68GameManager.Database.Tables("PlayerLinks"))
+            LinkView = New DataView(i68GameManager.Database.Tables("teamplayerlinks"))
             LinkView.RowFilter = "playerid = '" + CStr(ID) + "'"
             LinkView.Sort = "artificialkey"
             LinkView.RowStateFilter = DataViewRowState.CurrentRows
@@ -181,7 +181,7 @@ Public Class FifaPlayer
     Public Function UpdateTeamLinks() As Boolean
         Try
             Dim LinkView As DataView
-            LinkView = New DataView(i68GameManager.Database.Tables("PlayerLinks"))
+            LinkView = New DataView(i68GameManager.Database.Tables("teamplayerlinks"))
             LinkView.RowFilter = "playerid = '" + CStr(ID) + "'"
             LinkView.Sort = "artificialkey"
             LinkView.RowStateFilter = DataViewRowState.CurrentRows
@@ -214,10 +214,10 @@ Public Class FifaPlayer
 
             i68GameManager.Database.Tables("Players").Rows(RecordIndex)("FirstNameID") = FirstNameID
             i68GameManager.Database.Tables("Players").Rows(RecordIndex)("LastNameID") = LastNameID
-            i68GameManager.Database.Tables("Players").Rows(RecordIndex)("JerseyNameID") = FirstNameID
+            i68GameManager.Database.Tables("Players").Rows(RecordIndex)("PlayerJerseyNameID") = JerseyNameID
             i68GameManager.Database.Tables("Players").Rows(RecordIndex)("CommonNameID") = CommonNameID
-            i68GameManager.Database.Tables("Players").Rows(RecordIndex)("Nationality") = Nationality
-            i68GameManager.Database.Tables("Players").Rows(RecordIndex)("Birthdate") = Birthdate
+            i68GameManager.Database.Tables("Players").Rows(RecordIndex)("Nationality") = CountryID
+            i68GameManager.Database.Tables("Players").Rows(RecordIndex)("Birthdate") = ConvertDatetoGregorianCounter(Birthdate)
         End If
     End Sub
 End Class

@@ -178,7 +178,7 @@ Public Class FifaPlayerLink
         Catch ex As Exception
             Return False
         End Try
-        Return False
+        Return True
     End Function
 
     ''' <summary>

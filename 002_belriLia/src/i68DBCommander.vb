@@ -1738,11 +1738,13 @@ jump:
         Dim lastrowindex As Integer = myRefereeTableSorted.GetUpperBound(0)
         Dim sortedindex As Integer
         For sortedindex = 0 To lastrowindex
-            ' The links are gathered by the old id before the referee is renumbered.
+            ' The links are gathered by the old id before the referee is renumbered. Links already
+            ' renumbered in this loop are Modified and left out, so an old id equal to a new one
+            ' does not take them.
             Dim myLeaguelinkTable As New DataView(MainDatabase.Tables("leaguerefereelinks"))
             myLeaguelinkTable.Sort = "refereeid"
             myLeaguelinkTable.RowFilter = "refereeid = " & myRefereeTableSorted(sortedindex).Item("refereeid")
-            myLeaguelinkTable.RowStateFilter = DataViewRowState.CurrentRows
+            myLeaguelinkTable.RowStateFilter = DataViewRowState.Unchanged Or DataViewRowState.Added
             Dim myRefereeRow As DataRow = myRefereeTableSorted(sortedindex)
             myRefereeRow.Item("refereeid") = sortedindex + 1
             MainDatabase.Tables("referee").ImportRow(myRefereeRow)
