@@ -50,11 +50,11 @@ Partial Public Class i68FifaForm
                                 Text = Message
                             End If
 
-                        ' Codes 2, 4 and 5 share the one-button Alert style: their text says the
-                        ' application cannot run, so there is nothing to answer, and the callers do
-                        ' not read the returned DialogResult.
+                        ' Codes 2, 4 and 5 share the ConflictYN style even though their text
+                        ' says the application cannot run. The returned DialogResult is all the
+                        ' caller has to act on.
                         Case 2
-                            Style = i68MsgBox.DialogStyle.Alert
+                            Style = i68MsgBox.DialogStyle.ConflictYN
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Gioco non trovato!"
                                 Message = "L'eseguibile di Fifa non è stato individuato:"
@@ -89,7 +89,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 4
-                            Style = i68MsgBox.DialogStyle.Alert
+                            Style = i68MsgBox.DialogStyle.ConflictYN
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Versione del gioco non supportata!"
                                 Message = "Purtroppo questa applicazione supporta solo"
@@ -105,7 +105,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 5
-                            Style = i68MsgBox.DialogStyle.Alert
+                            Style = i68MsgBox.DialogStyle.ConflictYN
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Versione del gioco non supportata!"
                                 Message = "Purtroppo questa applicazione supporta"
@@ -511,7 +511,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 552
-                            Style = i68MsgBox.DialogStyle.Alert
+                            Style = i68MsgBox.DialogStyle.ConflictYN
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Pacchetto di distribuzione corrotto!"
                                 Message = "Non è stato individuato alcun file"
@@ -525,7 +525,7 @@ Partial Public Class i68FifaForm
                             End If
 
                         Case 554
-                            Style = i68MsgBox.DialogStyle.Alert
+                            Style = i68MsgBox.DialogStyle.ConflictYN
                             If _CurrentLanguage = ApplicationLanguages.Ita Then
                                 Title = "Errore dell'applicazione."
                                 Message = "Il programma non riesce a completare"

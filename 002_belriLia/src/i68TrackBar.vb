@@ -4,7 +4,7 @@ Imports System.ComponentModel
 ''' <summary>
 ''' Horizontal track bar drawn by the control itself: a sunken groove and a thumb in ThumbColor,
 ''' DragColor while the mouse drags it. A click on the groove moves the value by LargeChange
-''' toward the pointer; the arrow keys move it by one, Page Up and Page Down by LargeChange.
+''' toward the pointer.
 ''' </summary>
 <DefaultEvent("ValueChanged")> _
 <ToolboxBitmap(GetType(TrackBar))> _
@@ -89,7 +89,6 @@ Public Class i68TrackBar
         SetStyle(ControlStyles.DoubleBuffer, True)
         SetStyle(ControlStyles.ResizeRedraw, True)
         SetStyle(ControlStyles.UserPaint, True)
-        SetStyle(ControlStyles.Selectable, True)
         Size = New Size(104, 27)
     End Sub
 
@@ -115,13 +114,11 @@ Public Class i68TrackBar
             e.Graphics.FillRectangle(br, thumb)
         End Using
         ControlPaint.DrawBorder3D(e.Graphics, thumb, Border3DStyle.Raised)
-        If Focused Then ControlPaint.DrawFocusRectangle(e.Graphics, ClientRectangle)
     End Sub
 
     Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
         MyBase.OnMouseDown(e)
         If e.Button <> MouseButtons.Left Then Return
-        Focus()
         Dim left As Integer = ThumbLeft()
         If e.X >= left And e.X < left + ThumbWidth Then
             IsDragging = True
@@ -144,36 +141,6 @@ Public Class i68TrackBar
             IsDragging = False
             Invalidate()
         End If
-    End Sub
-
-    Protected Overrides Function IsInputKey(ByVal keyData As Keys) As Boolean
-        Select Case keyData
-            Case Keys.Left, Keys.Right, Keys.Up, Keys.Down
-                Return True
-        End Select
-        Return MyBase.IsInputKey(keyData)
-    End Function
-
-    Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
-        MyBase.OnKeyDown(e)
-        Select Case e.KeyCode
-            Case Keys.Left, Keys.Down : Value -= 1
-            Case Keys.Right, Keys.Up : Value += 1
-            Case Keys.PageDown : Value -= _LargeChange
-            Case Keys.PageUp : Value += _LargeChange
-            Case Keys.Home : Value = 0
-            Case Keys.End : Value = _Maximum
-        End Select
-    End Sub
-
-    Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
-        MyBase.OnGotFocus(e)
-        Invalidate()
-    End Sub
-
-    Protected Overrides Sub OnLostFocus(ByVal e As EventArgs)
-        MyBase.OnLostFocus(e)
-        Invalidate()
     End Sub
 
 End Class

@@ -9,36 +9,14 @@ Friend Module Kernel32Ini
 
     ''' <summary>
     ''' Copies the key's value (or lpDefault when the key is missing) into lpReturnedString, at most
-    ''' nSize - 1 characters, and returns the number copied. A value in matching quotes loses them.
-    ''' With lpAppName Nothing it gives every section name, with lpKeyName Nothing every key name of
-    ''' the section, each ended by a null character, the list by a second one.
+    ''' nSize - 1 characters, and returns the number copied.
     ''' </summary>
     Function GetPrivateProfileString(ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As StringBuilder, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
         Dim lines As List(Of String) = ReadLines(lpFileName, Nothing)
         Dim result As String = Nothing
-        If lpAppName Is Nothing Or lpKeyName Is Nothing Then
-            Dim names As New List(Of String)
-            Dim section As Integer = If(lpAppName Is Nothing, -1, FindSection(lines, lpAppName))
-            For i As Integer = section + 1 To lines.Count - 1
-                If lpAppName Is Nothing Then
-                    If SectionOf(lines(i)) IsNot Nothing Then names.Add(SectionOf(lines(i)))
-                ElseIf section < 0 OrElse SectionOf(lines(i)) IsNot Nothing Then
-                    Exit For
-                ElseIf KeyOf(lines(i)) IsNot Nothing Then
-                    names.Add(KeyOf(lines(i)))
-                End If
-            Next
-            Dim list As String = String.Join(vbNullChar, names) & vbNullChar
-            ' A list cut by the buffer still ends with two null characters.
-            If list.Length > nSize - 1 Then list = list.Substring(0, Math.Max(0, nSize - 2)) & vbNullChar
-            lpReturnedString.Length = 0
-            lpReturnedString.Append(list)
-            Return Math.Max(0, list.Length - 1)
-        End If
         Dim line As Integer = FindKey(lines, lpAppName, lpKeyName)
         If line >= 0 Then
             result = lines(line).Substring(lines(line).IndexOf("="c) + 1).Trim()
-            If result.Length >= 2 AndAlso (result(0) = """"c Or result(0) = "'"c) AndAlso result(result.Length - 1) = result(0) Then result = result.Substring(1, result.Length - 2)
         Else
             result = If(lpDefault, "").TrimEnd()
         End If
@@ -50,34 +28,26 @@ Friend Module Kernel32Ini
 
     ''' <summary>
     ''' Sets the key to lpString, adding the key or section when missing and the file when it does not
-    ''' exist. lpString Nothing deletes the key, lpKeyName Nothing the whole section. Returns 0 on
-    ''' failure, 1 on success.
+    ''' exist. Returns 0 on failure, 1 on success.
     ''' </summary>
     Function WritePrivateProfileString(ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
-        If lpAppName Is Nothing Or lpFileName Is Nothing Then Return 0
         Try
             Dim enc As Encoding = Nothing
             Dim lines As List(Of String) = ReadLines(lpFileName, enc)
             Dim section As Integer = FindSection(lines, lpAppName)
-            If lpKeyName Is Nothing Then
-                If section >= 0 Then lines.RemoveRange(section, SectionEnd(lines, section) - section)
+            Dim line As Integer = FindKey(lines, lpAppName, lpKeyName)
+            If line >= 0 Then
+                lines(line) = lpKeyName & "=" & lpString
+            ElseIf section >= 0 Then
+                ' After the section's last key, before any blank lines that close it.
+                Dim last As Integer = SectionEnd(lines, section)
+                Do While last > section + 1 AndAlso lines(last - 1).Trim() = ""
+                    last -= 1
+                Loop
+                lines.Insert(last, lpKeyName & "=" & lpString)
             Else
-                Dim line As Integer = FindKey(lines, lpAppName, lpKeyName)
-                If lpString Is Nothing Then
-                    If line >= 0 Then lines.RemoveAt(line)
-                ElseIf line >= 0 Then
-                    lines(line) = lpKeyName & "=" & lpString
-                ElseIf section >= 0 Then
-                    ' After the section's last key, before any blank lines that close it.
-                    Dim last As Integer = SectionEnd(lines, section)
-                    Do While last > section + 1 AndAlso lines(last - 1).Trim() = ""
-                        last -= 1
-                    Loop
-                    lines.Insert(last, lpKeyName & "=" & lpString)
-                Else
-                    lines.Add("[" & lpAppName & "]")
-                    lines.Add(lpKeyName & "=" & lpString)
-                End If
+                lines.Add("[" & lpAppName & "]")
+                lines.Add(lpKeyName & "=" & lpString)
             End If
             Using writer As New StreamWriter(lpFileName, False, enc)
                 For Each l As String In lines
@@ -94,7 +64,7 @@ Friend Module Kernel32Ini
         Dim lines As New List(Of String)
         ' The system code page, which here is UTF-8: written without a byte order mark, as Windows does.
         enc = If(TypeOf Encoding.Default Is UTF8Encoding, New UTF8Encoding(False), Encoding.Default)
-        If fileName Is Nothing OrElse Not File.Exists(fileName) Then Return lines
+        If Not File.Exists(fileName) Then Return lines
         Using reader As New StreamReader(fileName, enc, True)
             Do While reader.Peek() >= 0
                 lines.Add(reader.ReadLine())

@@ -1,8 +1,8 @@
-' Stand-in for the user32 window functions SetParent, GetWindowRect and MoveWindow that
-' i68Functions.StartDosProcess calls to place the command shell's window inside a tool's window:
-' same names and parameters, working on this program's own windows (found by Control.FromHandle).
-' A handle of no window here, such as the command shell stand-in's (it has none), gives 0, as
-' user32 does for a handle that is not a window.
+' Stand-in for the user32 window functions SetParent, GetWindowRect (called as GetWindow, the name
+' i68Functions gave it) and MoveWindow that i68Functions.StartDosProcess calls to place the command
+' shell's window inside a tool's window: same parameters, working on this program's own windows
+' (found by Control.FromHandle). A handle of no window here, such as the command shell stand-in's
+' (it has none), gives 0, as user32 does for a handle that is not a window.
 
 Friend Module User32
 
@@ -23,7 +23,7 @@ Friend Module User32
     ''' Fills lpRect with the window's screen edges in RECT order: left, top, right, bottom land
     ''' in X, Y, Width and Height. Returns 0 for a handle of no window.
     ''' </summary>
-    Function GetWindowRect(ByVal hwnd As IntPtr, ByRef lpRect As Rectangle) As Int32
+    Function GetWindow(ByVal hwnd As IntPtr, ByRef lpRect As Rectangle) As Int32
         Dim window As Control = Control.FromHandle(hwnd)
         If window Is Nothing Then Return 0
         Dim edges As Rectangle = If(window.Parent Is Nothing, window.Bounds, window.Parent.RectangleToScreen(window.Bounds))

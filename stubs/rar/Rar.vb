@@ -43,12 +43,8 @@ Module Rar
 
             Select Case command
                 Case "l"
-                    Dim logf As String = switches.FirstOrDefault(Function(s) s.ToLower.StartsWith("-logf="))
-                    If logf Is Nothing Then
-                        listed.ForEach(AddressOf Console.WriteLine)
-                    Else
-                        File.WriteAllLines(Path.Combine(here, logf.Substring(6)), listed)
-                    End If
+                    Dim logf As String = switches.First(Function(s) s.ToLower.StartsWith("-logf="))
+                    File.WriteAllLines(Path.Combine(here, logf.Substring(6)), listed)
                 Case "e"
                     If Not found Then
                         Console.Error.WriteLine("No files to extract")

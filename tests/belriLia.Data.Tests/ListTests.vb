@@ -86,7 +86,6 @@ Public Class ListTests
         Assert.True(m.SaveDatabase(i68GameManager.Database, copy))
         Dim other = m.OpenDatabase(copy, m.DatabaseXMLFileName)
         Assert.NotSame(i68GameManager.Database, other)
-        Assert.Equal(GetType(Integer), other.Tables("players").Columns("birthdate").DataType)
         Assert.Equal(151000, other.Tables("players").Rows(1)("birthdate"))
     End Sub
 

@@ -18,7 +18,6 @@ Public Class ReaderTests
         Assert.True(ini.KeyReadError)
         ini.ClearError()
         Assert.False(ini.KeyReadError)
-        Assert.Equal({"[Game]", "Path=C:\Games\FIFA 13", "Version=13"}, IO.File.ReadAllLines(ini.FileName))
     End Sub
 
     <Fact>

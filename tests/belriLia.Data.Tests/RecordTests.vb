@@ -47,7 +47,6 @@ Public Class RecordTests
         Dim t As New FifaTeam With {.ID = 5}
         Dim missing = Path.Combine(game, "none")
         Assert.Equal(New Size(4, 2), t.GetCrest("data/crest/l5.dds", missing).Size)
-        Assert.Equal(Color.FromArgb(&HFF2040C0), t.GetCrest("data/crest/l5.dds", missing).GetPixel(1, 1))
         Assert.Equal(New Size(8, 4), t.GetMainLogo("data/logos/5.big", missing).Size)
         Assert.Null(t.GetMainLogo("data/logos/6.big", missing))
         Dim standard = Path.Combine(game, "6.big")

@@ -28,11 +28,9 @@ Public Class ControlTests
     End Function
 
     <Fact>
-    Public Sub BevelBarClampsShowsItsLabelAutoIncrementsAndRaisesLogButtonClick()
+    Public Sub BevelBarClampsAutoIncrementsAndRaisesLogButtonClick()
         Dim bar As New i68BevelBar
         OnForm(Sub()
-                   bar.LabelText = "Loading kits"
-                   Assert.Equal("Loading kits", bar.LabelText)
                    bar.StepMinimum = 20
                    bar.StepMaximum = 60
                    bar.Value = 80
@@ -146,9 +144,8 @@ Public Class ControlTests
                    track.Value = 3
                    track.Value = 3
                    track.Value = 50
-                   Raise(track, "OnKeyDown", New KeyEventArgs(Keys.Left))
                    Raise(track, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 2, 5, 0))
-                   Assert.Equal({3, 10, 9, 4}, changes)
+                   Assert.Equal({3, 10, 5}, changes)
                End Sub, text, track)
     End Sub
 

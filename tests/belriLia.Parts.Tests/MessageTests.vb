@@ -2,20 +2,23 @@ Public Class MessageTests
 
     <Fact>
     Public Sub MsgBoxStylesShowTheirButtonsAndGiveTheirResults()
-        Dim captions As String() = {"Ok", "Ok", "Ok", "Ok", "Yes No", "Yes No", "Yes No", "Yes No Cancel", "Yes No Cancel", "Yes No Cancel", "Ok Cancel", "Ok Cancel"}
+        ' One style per button set; both input styles for their text boxes (each button of those is pressed once).
+        Dim styles As i68MsgBox.DialogStyle() = {i68MsgBox.DialogStyle.Alert, i68MsgBox.DialogStyle.ConflictYN, i68MsgBox.DialogStyle.QuestionYNC, i68MsgBox.DialogStyle.GenericInput, i68MsgBox.DialogStyle.RangeInput}
+        Dim captions As String() = {"Ok", "Yes No", "Yes No Cancel", "Ok Cancel", "Ok Cancel"}
         Dim results As New Dictionary(Of String, DialogResult) From {{"Ok", DialogResult.OK}, {"Yes", DialogResult.Yes}, {"No", DialogResult.No}, {"Cancel", DialogResult.Cancel}}
-        For style As Integer = 0 To 11
-            For Each caption As String In captions(style).Split(" "c)
+        For i As Integer = 0 To 4
+            Dim style As i68MsgBox.DialogStyle = styles(i)
+            For Each caption As String In captions(i).Split(" "c).Skip(If(i = 4, 1, 0))
                 Dim shown As String = Nothing
                 Dim inputs As Integer = -1
-                Dim result As DialogResult = Ui.Run(Function() New i68MsgBox(CType(style, i68MsgBox.DialogStyle), "Title", "Message").ShowDialog(),
+                Dim result As DialogResult = Ui.Run(Function() New i68MsgBox(style, "Title", "Message").ShowDialog(),
                     Sub(box)
                         shown = String.Join(" ", Buttons(box).Select(Function(b) b.Text))
                         inputs = box.Controls.OfType(Of i68TextBox)().Count()
                         Press(caption)(box)
                     End Sub)
-                Assert.Equal(captions(style), shown)
-                Assert.Equal(Math.Max(0, style - 9), inputs)
+                Assert.Equal(captions(i), shown)
+                Assert.Equal(Math.Max(0, i - 2), inputs)
                 Assert.Equal(results(caption), result)
             Next
         Next

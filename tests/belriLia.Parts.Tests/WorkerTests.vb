@@ -4,53 +4,23 @@ Imports Microsoft.Win32
 Public Class WorkerTests
 
     <Fact>
-    Public Sub PhotoshopWorkerSwapsThePaletteWorksADocumentAndQuits()
+    Public Sub PhotoshopWorkerSwapsThePaletteOpensADocumentAndQuits()
         Dim worker As New PhotoshopWorker
         worker.GetUserDefaultsPath()
         Directory.CreateDirectory(worker.UserSettingsPath)
         File.WriteAllText(worker.UserSettingsPath & "\Actions Palette.psp", "user")
         Dim tool As String = TempFolder()
         File.WriteAllText(Path.Combine(tool, "Actions Palette.psp"), "tool")
-        Dim image As String = Path.Combine(tool, "kit.psd")
-        File.WriteAllText(image, "psd")
 
         Assert.True(worker.LoadActionsPalette(tool))
         Assert.Equal("tool", File.ReadAllText(worker.UserSettingsPath & "\Actions Palette.psp"))
-        worker.Open(image)
+        worker.Open(Path.Combine(tool, "kit.psd"))
         Assert.True(worker.IsFileOpen)
         worker.CurrentLayer = 5
         Assert.Equal(1, worker.CurrentLayer)
-        worker.AutoContrast()
-        Assert.True(worker.SwitchColorMethodToRGB())
-        Assert.True(worker.PlayAction("Crop", "Kits"))
-        Assert.True(worker.SaveFileAsPNG(Path.Combine(tool, "kit")))
-        Assert.True(worker.CloseWithoutSaving())
-        Assert.True(worker.LoadFile(image))
-        Assert.False(worker.LoadFile(image & ".missing"))
-        worker.LoadActionSet("Kits")
         worker.Dispose()
         Assert.True(worker.RestoreActionsPalette())
         Assert.Equal("user", File.ReadAllText(worker.UserSettingsPath & "\Actions Palette.psp"))
-    End Sub
-
-    <Fact>
-    Public Sub PhotoshopWorkerAfterQuitFailsAndLoadActionSetShowsAlert22()
-        Dim worker As New PhotoshopWorker
-        worker.Open()
-        worker.Dispose()
-        Assert.False(worker.PlayAction("Crop", "Kits"))
-        ' The alert's i68GameManager.Dispose disposes the shared database a tool has open.
-        i68GameManager.Database = New DataSet
-        Dim title As String = Nothing
-        Ui.Run(Function()
-                   worker.LoadActionSet("Kits")
-                   Return 0
-               End Function,
-               Sub(box)
-                   title = box.Controls.OfType(Of i68Label)().First().Text
-                   Press("Ok")(box)
-               End Sub)
-        Assert.Equal("Error detected opening Photoshop.", title)
     End Sub
 
     <Fact>

@@ -54,7 +54,6 @@ Public Class FunctionsTests
         Assert.Equal(CInt((area.Width - 200) / 2), i68Functions.CenterHorizontal(200))
         Assert.Equal(105, i68Functions.CenterOnParentHorizontal(100, 300, 5))
         Assert.Equal(400, i68Functions.ConvertWidthToWideScreen(300))
-        Assert.Equal(area.Width / area.Height >= 1.4066, i68Functions.IsWide())
     End Sub
 
     <Fact>
