@@ -161,6 +161,9 @@ Public Class i68BevelBar
             Return bar.Value
         End Get
         Set(ByVal Value As Integer)
+            ' A value set on the increment or a worker thread is handed to the bar's own thread:
+            ' under Mono, unlike Windows, painting across threads breaks the drawing.
+            If InvokeRequired AndAlso IsHandleCreated Then BeginInvoke(New Action(Of Integer)(Sub(v) Me.Value = v), Value) : Exit Property
             ' This compares the requested value before clamping, so asking for a value that would
             ' clamp to the current one still repaints.
             If (bar.Value = Value) Then

@@ -311,7 +311,9 @@ GoOut:
 
         Try
             If Not IsNothing(Me) Then
-                Me.Close()
+                ' Closed, with the application, on the form's own thread: ExitApplication mostly runs
+                ' on a worker thread, where Mono would close and dispose the forms across threads.
+                Me.Invoke(New MethodInvoker(AddressOf Application.Exit))
             End If
 
             ' Errors from closing or aborting the worker are ignored so that Application.Exit is
@@ -498,8 +500,8 @@ GoOut:
         End If
 
         ' These paths must be set before OpenDBFile and before the backup below.
-        Manager.DatabaseFileName = i68GameManager.GamePath & "\game\data\db\fifa_ng_db.db"
-        Manager.DatabaseXMLFileName = i68GameManager.GamePath & "\game\data\db\fifa_ng_db-meta.xml"
+        Manager.DatabaseFileName = i68GameManager.GamePath & "\Game\data\db\fifa_ng_db.db"
+        Manager.DatabaseXMLFileName = i68GameManager.GamePath & "\Game\data\db\fifa_ng_db-meta.xml"
 
         If RequiresDatabase Then
             OpenDBFile()

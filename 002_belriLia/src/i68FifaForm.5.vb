@@ -132,7 +132,7 @@ Partial Public Class i68FifaForm
                 ' because these files edit it in place rather than replacing a file.
                 Case ".dbt", ".dbc"
                     If canModifyDB = True Then
-                        Dim TheDBResource As String = i68GameManager.GamePath & "\game\data\db\fifa_ng_db.db"
+                        Dim TheDBResource As String = i68GameManager.GamePath & "\Game\data\db\fifa_ng_db.db"
                         Dim TheDBTarget As String = Manager.BackupPath & "\fifa_ng_db.db"
                         If File.Exists(TheDBResource) Then
                             Try
@@ -496,9 +496,9 @@ Partial Public Class i68FifaForm
                 Exit Sub
             End If
 
-            If Not Directory.Exists(i68GameManager.GamePath & "\game\data\db") Then
+            If Not Directory.Exists(i68GameManager.GamePath & "\Game\data\db") Then
                 Try
-                    Directory.CreateDirectory(i68GameManager.GamePath & "\game\data\db")
+                    Directory.CreateDirectory(i68GameManager.GamePath & "\Game\data\db")
                 Catch ex As Exception
                     Sentinel.ShowMessage(126, "...\data\db")
                     Exit Sub

@@ -658,6 +658,7 @@ Partial Public Class i68FifaForm
         WriteLogLine("***************************")
 
         Wait()
+        CurrentStatus = FormStatusModes.Waiting
 
     End Sub
 #End Region

@@ -261,7 +261,7 @@ Public Module i68Functions
         myPidHandle = myPid.MainWindowHandle
 
         MainWindowSize = New Rectangle
-        GetWindowRect(myPidHandle, MainWindowSize)
+        GetWindow(myPidHandle, MainWindowSize)
 
         DosSize = New Rectangle
         ' Shifts the console up by 8% and left by 0.5% of the host size, with 110% height. For an
@@ -917,7 +917,7 @@ Public Module i68Functions
 
         ' Compares the first three characters ignoring case: "x86" or an empty value gives "32b",
         ' and anything else gives "64b". A 32-bit process on 64-bit Windows also sees "x86" here.
-        Return IIf(String.IsNullOrEmpty(sProcessorArchitecture) Or
+        Return IIf(String.IsNullOrEmpty(sProcessorArchitecture) OrElse
             String.Compare(sProcessorArchitecture, 0, "x86", 0, 3, True) = 0, 32, 64).ToString & "b"
 
 

@@ -220,11 +220,11 @@ Public Class i68GameManager
                 .ProgramPath = ResourcesPath
                 .FifaPath = GamePath
                 .WorkingPath = GamePath
-                .CurrentArchive = "data0.big"
+                .CurrentArchive = "data0"
                 ' Only the file name of FifaFileName is kept; the entry is always looked up under
                 ' data/db/ in data0.
                 .WorkingFile = "data/db/" & IO.Path.GetFileName(FifaFileName)
-                If IO.File.Exists(GamePath & "\game\" & .CurrentArchive & ".big") Then
+                If IO.File.Exists(GamePath & "\Game\" & .CurrentArchive & ".big") Then
                     .ExtractFileAs(FifaFileName)
                     If IO.File.Exists(FifaFileName) Then
                         ' Fifa12 keeps the extracted file as it is. Fifa11 decompresses it, then
@@ -236,6 +236,7 @@ Public Class i68GameManager
                             Case GameVersions.Fifa11
                                 .DecompressFile(FifaFileName)
                                 .RemoveFile()
+                                .CurrentArchive &= ".big"
                                 .RemoveBHReference()
                             Case Else
                                 Debugger.Break()
@@ -256,8 +257,8 @@ Public Class i68GameManager
     End Function
     ''' <summary>
     ''' BigFileNumber picks data&lt;n&gt;.big. The lowered, forward-slash name is at once the
-    ''' archive entry, the target handed to ExtractFileAs and the path checked afterwards. A
-    ''' successful extract is always followed by DecompressFile.
+    ''' archive entry and the target handed to ExtractFileAs; the tool writes it under ProgramPath,
+    ''' where it is checked afterwards. A successful extract is always followed by DecompressFile.
     ''' </summary>
     Public Function ExtractFifaFilefromDataBigFiles(ByVal FifaFileName As String, ByVal BigFileNumber As Integer) As Boolean
         Dim FifaFSManager As New FifaFSWorker
@@ -271,9 +272,9 @@ Public Class i68GameManager
                 ' check. Example: 3 gives "data3", checked as "Game\data3.big".
                 .CurrentArchive = "data" & BigFileNumber
                 .WorkingFile = FifaFileName
-                If IO.File.Exists(GamePath & "\game\" & .CurrentArchive & ".big") Then
+                If IO.File.Exists(GamePath & "\Game\" & .CurrentArchive & ".big") Then
                     .ExtractFileAs(FifaFileName)
-                    If IO.File.Exists(FifaFileName) Then
+                    If IO.File.Exists(.ProgramPath & "\" & FifaFileName) Then
                         .DecompressFile(FifaFileName)
                     Else
                         Return False

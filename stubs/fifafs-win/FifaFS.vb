@@ -3,7 +3,7 @@
 '   -l <big> <list.txt>        list the entries, one a line: name (with "/"), size and offset, separated by ";"
 '   -makebh <big>              write the .bh index beside the archive, every entry switched on
 '   -e <big> <entry> <out>     copy the entry's stored bytes into <out>, making its folder
-'   -delfrombh <big> <entry>   switch the entry off (hash 0) in the .bh beside the archive
+'   -delfrombh <big> <entry>   switch the entry off (hash 0) in the .bh beside the archive (by the name's hash when -del dropped it)
 '   -del <big> <entry>         drop the entry from the archive's directory; the other entries keep their offsets
 '   -decompress <file>         unpack a RefPack (QFS) file, one starting with 10 FB, in place; others stay as they are
 ' The .big and .bh layouts and the name hash are those that 001_ObleVia's BhClass reads and writes (BigEinlesen,
@@ -33,7 +33,7 @@ Module FifaFS
                         File.WriteAllBytes(args(3), r.ReadBytes(e.Size))
                     End Using
                 Case "-delfrombh"
-                    Dim hash As ULong = FindEntry(ReadBig(args(1)), args(2)).Hash
+                    Dim hash As ULong = If(ReadBig(args(1)).FirstOrDefault(Function(e) String.Equals(e.Name, args(2), StringComparison.OrdinalIgnoreCase)), New Entry With {.Hash = NameHash(args(2))}).Hash
                     Dim rows As List(Of Entry) = ReadBh(BhOf(args(1)))
                     rows.Where(Function(r) r.Hash = hash).ToList.ForEach(Sub(r) r.Hash = 0)
                     WriteBh(BhOf(args(1)), rows)

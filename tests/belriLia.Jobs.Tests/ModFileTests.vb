@@ -1,0 +1,75 @@
+''' <summary>L4-L7: mod files and index maintenance through the base form's jobs, as the example program runs them.</summary>
+Public Class ModFileTests
+
+    <Fact>
+    Public Sub CheckFilesClassifiesAndLogsEachModFile()
+        NewGame(i68GameManager.GameVersions.Fifa13)
+        Dim form As belriLiaExample.ExampleForm = NewForm()
+        Dim list As List(Of i68FifaForm.PatchFile) = NewMod(form)
+        RunJob(Sub() form.CheckFiles(list, form.ModsPath))
+
+        Dim kit As i68FifaForm.PatchFile = Find(list, "kit_1_0_0.rx3")
+        Assert.True(kit.IsBHIndexedFile)
+        Assert.Equal(GameFolder & "\Game\data\sceneassets\kit\kit_1_0_0.rx3", kit.FifaName)
+        Assert.True(Find(list, "teamkits.dbt").IsDBCommandFile)
+        Assert.True(Find(list, "boots.dbc").IsDBCommandFile)
+        Assert.True(Find(list, "x.rmc").IsRMODCommandFile)
+        Assert.True(Find(list, "readme.txt").IsUnknownFile)
+        Dim log As String = LogText()
+        Assert.Contains("File found in the .big archives: kit_1_0_0.rx3", log)
+        Assert.Contains("Identified database table", log)
+        Assert.Contains("Identified db commands file", log)
+        Assert.Contains("Identified rev.mod commands file", log)
+        Assert.Contains("Unknown file found: readme.txt", log)
+    End Sub
+
+    <Fact>
+    Public Sub InstallFilesAppliesTheModAndUninstallFilesTakesItBack()
+        Dim m As i68GameManager = NewGame(i68GameManager.GameVersions.Fifa13)
+        Dim form As belriLiaExample.ExampleForm = NewForm()
+        RunJob(AddressOf form.OpenDBFile)
+        NewMod(form)
+        Dim game As String = GameFolder & "/Game/"
+
+        RunExampleJob(form, 1)
+        Assert.Equal({9, 9}, File.ReadAllBytes(game & KitEntry).Select(Function(b) CInt(b)))
+        Assert.Equal("-- y mod", File.ReadAllText(game & LooseLuaEntry))
+        Assert.All(BhHashes(game & "data0.bh"), Sub(h) Assert.Equal(0UL, h))
+        Dim kits As DataTable = i68GameManager.Database.Tables("teamkits")
+        Assert.Equal(634, kits.Select("teamtechid = 2").Single()("teamkitid"))
+        Assert.Equal(5, i68GameManager.Database.Tables("players").Rows(0)("shoetypecode"))
+        Assert.Equal("-- x" & vbLf & "-- rev mod", File.ReadAllText(game & LuaEntry))
+        Assert.True(File.Exists(m.BackupPath & "/fifa_ng_db.db"))
+        Assert.Equal("-- x" & vbLf, File.ReadAllText(m.BackupPath & "/x.lua"))
+
+        RunExampleJob(form, 2)
+        Assert.False(File.Exists(game & KitEntry))
+        Assert.Equal("-- y before", File.ReadAllText(game & LooseLuaEntry))
+    End Sub
+
+    <Fact>
+    Public Sub IndexesAreRestoredRegeneratedAndReferencesDeleted()
+        Dim m As i68GameManager = NewGame(i68GameManager.GameVersions.Fifa13)
+        Dim form As belriLiaExample.ExampleForm = NewForm()
+        Dim bh As String = GameFolder & "/Game/data0.bh"
+        File.Copy(bh, PrgData & "/FifaFiles/data0.bh")
+
+        m.DeleteFileReference(0, KitEntry)
+        RunExampleJob(form, 3)
+        Assert.DoesNotContain(0UL, BhHashes(bh))
+        Assert.True(File.Exists(GameFolder & "/Game/data0.lanvinor"))
+
+        m.DeleteFileReference(0, KitEntry)
+        RunExampleJob(form, 4)
+        Assert.DoesNotContain(0UL, BhHashes(bh))
+
+        For Each entry As String In {LuaEntry, KitEntry}
+            Directory.CreateDirectory(Path.GetDirectoryName(GameFolder & "/Game/" & entry))
+            File.WriteAllText(GameFolder & "/Game/" & entry, "")
+        Next
+        m.GetFifaFilesList()
+        RunExampleJob(form, 0)
+        Assert.Equal({False, False, True, True, False}, BhHashes(bh).Select(Function(h) h = 0))
+    End Sub
+
+End Class
