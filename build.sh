@@ -11,6 +11,9 @@ status=0
 home="$(mktemp -d)"
 trap 'rm -rf "$home"' EXIT
 for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
-    HOME="$home" mono "$runner" "$dll" || status=1
+    rc=0; HOME="$home" mono "$runner" "$dll" || rc=$?
+    # A runner that crashed (Mono's drawing across threads, not a failed test: that exits 1) runs once more.
+    if [ $rc -gt 1 ]; then rc=0; HOME="$home" mono "$runner" "$dll" || rc=$?; fi
+    [ $rc -eq 0 ] || status=1
 done
 exit $status

@@ -33,27 +33,32 @@ Public Class ExampleRun
 
     ''' <summary>
     ''' Writes the settings the program reads at start (game folder and language), or none for a first start,
-    ''' starts the program, runs the scenario and ends the program if the scenario left it open.
+    ''' starts the program, runs the scenario and ends the program if the scenario left it open. A host form
+    ''' of the test's own runs instead of the example without an entry assembly: Mono then names its files
+    ''' after the calling assembly, belriLia (belriLia.ini, belriLia.log).
     ''' </summary>
-    Shared Sub Run(game As String, scenario As Action, Optional withSettings As Boolean = True)
+    Shared Sub Run(game As String, scenario As Action, Optional withSettings As Boolean = True, Optional host As Type = Nothing)
+        Dim ini As String = Path.Combine(ServiceFolder, If(host Is Nothing, "belriLiaExample", "belriLia") & ".ini")
         Directory.CreateDirectory(ServiceFolder)
-        File.Delete(Path.Combine(ServiceFolder, "belriLiaExample.ini"))
-        If withSettings Then File.WriteAllLines(Path.Combine(ServiceFolder, "belriLiaExample.ini"), {"[Settings]", "DefaultLanguage=1", "DefaultPath=" & game, "GameVersion=13"})
+        File.Delete(ini)
+        If withSettings Then File.WriteAllLines(ini, {"[Settings]", "DefaultLanguage=1", "DefaultPath=" & game, "GameVersion=13"})
         Dim args() As String = Environment.GetCommandLineArgs()
         mono_runtime_set_main_args(1, {Path.Combine(Bin, "belriLiaExample.exe")})
         Dim domain As AppDomain = AppDomain.CreateDomain("belriLiaExample", Nothing, Bin, Nothing, False)
         domain.SetData("Game", game)
         Try
-            Dim failure As String = CType(domain.CreateInstanceAndUnwrap(GetType(ExampleRun).Assembly.FullName, GetType(ExampleRun).FullName), ExampleRun).RunHere(scenario)
+            Dim failure As String = CType(domain.CreateInstanceAndUnwrap(GetType(ExampleRun).Assembly.FullName, GetType(ExampleRun).FullName), ExampleRun).RunHere(scenario, host?.AssemblyQualifiedName)
             If failure IsNot Nothing Then Throw New Xunit.Sdk.XunitException(failure)
         Finally
             mono_runtime_set_main_args(args.Length, args)
         End Try
     End Sub
 
-    Function RunHere(scenario As Action) As String
+    Function RunHere(scenario As Action, host As String) As String
         sched_setaffinity(0, New IntPtr(8), 1UL)
-        Dim ui As New Thread(Sub() AppDomain.CurrentDomain.ExecuteAssembly(Path.Combine(Bin, "belriLiaExample.exe"))) With {.IsBackground = True}
+        Dim ui As New Thread(Sub()
+                                 If host Is Nothing Then AppDomain.CurrentDomain.ExecuteAssembly(Path.Combine(Bin, "belriLiaExample.exe")) Else Application.Run(Activator.CreateInstance(Type.GetType(host)))
+                             End Sub) With {.IsBackground = True}
         ui.SetApartmentState(ApartmentState.STA)
         ui.Start()
         Dim failure As String = Nothing
@@ -62,8 +67,8 @@ Public Class ExampleRun
         Catch ex As Exception
             failure = ex.ToString
         End Try
-        If Not ui.Join(0) AndAlso Program IsNot Nothing Then
-            Dim form As i68FifaForm = Program
+        Dim form As i68FifaForm = Application.OpenForms.OfType(Of i68FifaForm).FirstOrDefault
+        If Not ui.Join(0) AndAlso form IsNot Nothing Then
             Dim quit As New Thread(AddressOf form.ExitApplication)
             quit.Start()
         End If
