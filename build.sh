@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # Builds every project of All.slnx and runs each test assembly with xunit's console runner under Mono.
 # Run it under a display (xvfb-run -a) with MONO_IOMAP=all, as .ci/run does.
-set -e
+set -e -o pipefail
 cd "$(dirname "$0")"
 export PATH="$PWD/stubs/bin:$PATH"
 dotnet build All.slnx -nologo -v q
@@ -9,11 +9,15 @@ runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tool
 status=0
 # The tests make the program's folders under <home>/Documents: they get a home of their own.
 home="$(mktemp -d)"
-trap 'rm -rf "$home"' EXIT
+log="$(mktemp)"
+trap 'rm -rf "$home" "$log"' EXIT
+# One processor: belriLia's worker threads draw on its forms, which Mono's Windows Forms does not
+# guard across threads. A runner that crashed on that (no summary printed) runs once more.
 for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
-    rc=0; HOME="$home" mono "$runner" "$dll" || rc=$?
-    # A runner that crashed (Mono's drawing across threads, not a failed test: that exits 1) runs once more.
-    if [ $rc -gt 1 ]; then rc=0; HOME="$home" mono "$runner" "$dll" || rc=$?; fi
+    for try in 1 2; do
+        rc=0; HOME="$home" taskset -c 0 mono "$runner" "$dll" 2>&1 | tee "$log" || rc=$?
+        grep -q "TEST EXECUTION SUMMARY" "$log" && break
+    done
     [ $rc -eq 0 ] || status=1
 done
 exit $status
