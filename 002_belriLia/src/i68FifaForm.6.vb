@@ -629,6 +629,7 @@ Partial Public Class i68FifaForm
         ' rewritten table is included in the save.
         If Me.needDBTeamLinksSort Then
             Dim dbcmd As New i68DBCommander
+            dbcmd.Bar = bbBar
             dbcmd.RewriteTeamPlayerLinksTable(i68GameManager.Database)
         End If
 

@@ -29,8 +29,10 @@ Public Class FormTests
     Shared Sub UpdateCancelScenario()
         Started()
         EditTeamName("Changed Team")
+        ExampleRun.Program.needDBTeamLinksSort = True
         ExampleRun.Press(ExampleRun.Program.btnDBUpdate)
         ExampleRun.WaitFor(Function() SavedTeamName() = "Changed Team", "the saved database")
+        Assert.Equal(10, ReadDatabase(ExampleRun.Game).Tables("teamplayerlinks").Rows(0)("playerid"))
         ExampleRun.WaitFor(Function() ExampleRun.Program.CurrentStatus = i68FifaForm.FormStatusModes.Waiting, "Waiting after UPDATE")
         EditTeamName("Unsaved Team")
         ExampleRun.Press(ExampleRun.Program.btnDBCancel)

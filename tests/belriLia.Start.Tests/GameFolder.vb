@@ -26,7 +26,7 @@ Public Module GameFolder
         Return game
     End Function
 
-    ''' <summary>A small database: teams (teamid, teamname, assetid) with two rows.</summary>
+    ''' <summary>A small database: teams (teamid, teamname, assetid) and two team-player links out of team order.</summary>
     Function NewDatabase() As DataSet
         Dim db As New DataSet("fifa_ng_db")
         Dim teams As DataTable = db.Tables.Add("teams")
@@ -35,6 +35,12 @@ Public Module GameFolder
         teams.Columns.Add("assetid", GetType(Integer))
         teams.Rows.Add(1, "First Team", 1)
         teams.Rows.Add(2, "Second Team", 2)
+        Dim links As DataTable = db.Tables.Add("teamplayerlinks")
+        For Each c As String In {"artificialkey", "teamid", "playerid", "position", "jerseynumber"}
+            links.Columns.Add(c, GetType(Integer))
+        Next
+        links.Rows.Add(0, 2, 20, 3, 9)
+        links.Rows.Add(1, 1, 10, 5, 7)
         Return db
     End Function
 
