@@ -4,26 +4,6 @@ Imports System.Text
 ' Writes the small files the tests read, in BhClass's layouts: .big (BigEinlesen), .bh (BHUeberpruefen, rwBh)
 ' and a chunkzip file of Deflate chunks (decompressLzmaFile).
 Module TestFiles
-    Function Be(value As Integer) As Byte()
-        Dim b = BitConverter.GetBytes(value)
-        Array.Reverse(b)
-        Return b
-    End Function
-
-    ' A .big holding each name with its content (five bytes when none is given).
-    Sub WriteBig(file As String, names As String(), ParamArray contents As Byte()())
-        If contents.Length = 0 Then contents = names.Select(Function(n) Encoding.ASCII.GetBytes("00000")).ToArray()
-        Dim offset = 16 + names.Sum(Function(n) n.Length + 9)
-        Using w As New BinaryWriter(IO.File.Create(file))
-            w.Write(Encoding.ASCII.GetBytes("BIGF")) : w.Write(0) : w.Write(Be(names.Length)) : w.Write(Be(offset))
-            For i = 0 To names.Length - 1
-                w.Write(Be(offset)) : w.Write(Be(contents(i).Length)) : w.Write(Encoding.ASCII.GetBytes(names(i) & vbNullChar))
-                offset += contents(i).Length
-            Next
-            For Each c In contents : w.Write(c) : Next
-        End Using
-    End Sub
-
     ' A .bh for those names: a checked one carries its name's hash, an unchecked one 0.
     Sub WriteBh(file As String, names As String(), checks As Boolean())
         Using w As New BinaryWriter(IO.File.Create(file))

@@ -7,7 +7,7 @@ Public Class CommanderTests
     <Fact>
     Sub CommandFileAssignsPlayerBoots()
         Dim c = Commander()
-        Dim f = Path.Combine(TempDir(), "boots.dbc")
+        Dim f = Path.Combine(TempFolder(), "boots.dbc")
         IO.File.WriteAllLines(f, {"AssignPlayerBoot 2, 45", "assignplayerboot 99 1", "other 1 2"})
         c.ScanCommandFile(f)
         Assert.Equal({"2:45:30:31:0"}, Values("players", "shoetypecode > 0", "", "playerid", "shoetypecode", "shoecolorcode1", "shoecolorcode2", "shoedesigncode"))
@@ -33,7 +33,7 @@ Public Class CommanderTests
 
         Dim dbt As New DataSet
         AddTable(dbt, "teamkits", "teamkitid,teamtechid,teamkittypetechid,CollarType", {1, 7, 3, 2}, {2, 5, 2, 8})
-        Dim d = TempDir()
+        Dim d = TempFolder()
         WriteTxtTable(Path.Combine(d, "teamkits.dbt"), dbt.Tables(0))
         Dim txt As New TXTFile With {.Path = d, .FileName = "teamkits.dbt", .EncodingSet = "unicode"}
         txt.LoadTable()

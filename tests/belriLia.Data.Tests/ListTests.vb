@@ -36,7 +36,7 @@ Public Class ListTests
     <Fact>
     Sub TeamsFromEATextI68UnicodeTableAndExcelFile()
         Dim m = OpenManager()
-        Dim d = TempDir()
+        Dim d = TempFolder()
         WriteTxtTable(Path.Combine(d, "teams.txt"), i68GameManager.Database.Tables("teams"))
         WriteTxtTable(Path.Combine(d, "team_country.txt"), i68GameManager.Database.Tables("nations"))
         WriteTxtTable(Path.Combine(d, "nations.txt"), i68GameManager.Database.Tables("nations"))
@@ -62,7 +62,7 @@ Public Class ListTests
     <Fact>
     Sub ExtraDataByNameNeedsTheShortNameInsideTheTeamName()
         Dim m = OpenManager()
-        Dim d = TempDir()
+        Dim d = TempFolder()
         WriteXlsx(Path.Combine(d, "x.xlsx"), i68Columns.Split(","c), {9.0, "Juve", Nothing, "Juv", Nothing, Nothing, 0.0, 1.0})
         m.Teams.Add(New FifaTeam With {.ID = 9, .MainName = "Juventus"})
         m.Teams.Add(New FifaTeam With {.ID = 8, .MainName = "Torino"})
@@ -82,7 +82,7 @@ Public Class ListTests
         Assert.True(m.OpenDatabase())
         Assert.Equal("AS Roma", i68GameManager.Database.Tables("teams").Select("teamid = 5")(0)("teamname"))
         Assert.Equal(DataRowState.Unchanged, i68GameManager.Database.Tables("teams").Rows(0).RowState)
-        Dim copy = Path.Combine(TempDir(), "copy.db")
+        Dim copy = Path.Combine(TempFolder(), "copy.db")
         Assert.True(m.SaveDatabase(i68GameManager.Database, copy))
         Dim other = m.OpenDatabase(copy, m.DatabaseXMLFileName)
         Assert.NotSame(i68GameManager.Database, other)

@@ -2,7 +2,7 @@
 Public Class ReaderTests
     <Fact>
     Sub IniKeysWrittenReadAndMissingKeyFlagged()
-        Dim ini As New INIFile With {.FileName = Path.Combine(TempDir(), "settings"), .SectionName = "Game", .KeyName = "Path"}
+        Dim ini As New INIFile With {.FileName = Path.Combine(TempFolder(), "settings"), .SectionName = "Game", .KeyName = "Path"}
         Assert.EndsWith("settings.ini", ini.FileName)
         ini.WriteKey("C:\Games\FIFA 13")
         ini.KeyName = "Version"
@@ -22,7 +22,7 @@ Public Class ReaderTests
 
     <Fact>
     Sub TextTableLinesAndSearch()
-        Dim d = TempDir()
+        Dim d = TempFolder()
         IO.File.WriteAllLines(Path.Combine(d, "kits.txt"), {"teamid" & vbTab & "name" & vbTab & "note", "5" & vbTab & "Roma" & vbTab & "a" & vbTab & "b", "7" & vbTab & "Lazio" & vbTab})
         Dim t As New TXTFile With {.Path = d, .FileName = "kits.txt", .FullName = Path.Combine(d, "kits.txt")}
         Assert.True(t.LoadTable())
@@ -40,7 +40,7 @@ Public Class ReaderTests
 
     <Fact>
     Sub WorkbookSheetsLoaded()
-        Dim f = Path.Combine(TempDir(), "teams.xlsx")
+        Dim f = Path.Combine(TempFolder(), "teams.xlsx")
         WriteXlsx(f, {"fifaid", "name", "founded"}, {5.0, "Roma", 1927.0}, {7.0, "Lazio", Nothing})
         Dim x As New XLSXFile With {.FullName = f}
         Assert.True(x.Load())

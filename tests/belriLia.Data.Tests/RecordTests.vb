@@ -21,7 +21,7 @@ Public Class RecordTests
 
     <Fact>
     Sub TeamDataFromI68ExcelFileAndUnicodeTable()
-        Dim d = TempDir()
+        Dim d = TempFolder()
         WriteXlsx(Path.Combine(d, "t.xlsx"), i68Columns.Split(","c), {4.0, "Lazio", "SS Lazio 1900", "LAZ", "Roma", 7.0, 27.0, 1.0})
         Dim t As New FifaTeam With {.MainName = "SS Lazio"}
         Assert.True(t.LoadDatafromi68ExcelFile(d, "t.xlsx"))
@@ -38,7 +38,7 @@ Public Class RecordTests
     ' large logo written and read back through FifaLibrary11.Team.
     <Fact>
     Sub TeamCrestAndLogos()
-        Dim game = TempDir()
+        Dim game = TempFolder()
         Directory.CreateDirectory(Path.Combine(game, "Game"))
         Dim logoBig = Big({"logo/5.dds"}, Dds(8, 4))
         IO.File.WriteAllBytes(Path.Combine(game, "Game", "data0.big"), Big({"data/crest/l5.dds", "data/logos/5.big"}, Dds(4, 2), logoBig))

@@ -59,33 +59,6 @@ Module GameSetup
         Return db
     End Function
 
-    ''' <summary>The .big layout: "BIGF", size, count and header size big-endian, per entry offset, size and name.</summary>
-    Sub WriteBig(big As String, entries As Dictionary(Of String, Byte()))
-        Dim header As Integer = 16 + entries.Keys.Sum(Function(n) 9 + n.Length)
-        Using w As New BinaryWriter(File.Create(big))
-            w.Write(Text.Encoding.ASCII.GetBytes("BIGF"))
-            w.Write(0)
-            w.Write(BE(entries.Count))
-            w.Write(BE(header))
-            Dim offset As Integer = header
-            For Each e In entries
-                w.Write(BE(offset))
-                w.Write(BE(e.Value.Length))
-                w.Write(Text.Encoding.ASCII.GetBytes(e.Key & vbNullChar))
-                offset += e.Value.Length
-            Next
-            For Each e In entries
-                w.Write(e.Value)
-            Next
-        End Using
-    End Sub
-
-    Function BE(v As Integer) As Integer
-        Dim b() As Byte = BitConverter.GetBytes(v)
-        Array.Reverse(b)
-        Return BitConverter.ToInt32(b, 0)
-    End Function
-
     ''' <summary>The name hashes of the .bh, in entry order (0 = switched off).</summary>
     Function BhHashes(bh As String) As List(Of ULong)
         Dim data() As Byte = File.ReadAllBytes(bh)

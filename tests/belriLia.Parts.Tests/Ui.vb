@@ -42,10 +42,4 @@ Module Ui
         Return Sub(box) Click(Buttons(box).First(Function(b) b.Text = caption))
     End Function
 
-    Function TempFolder() As String
-        Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Directory.CreateDirectory(folder)
-        Return folder
-    End Function
-
 End Module

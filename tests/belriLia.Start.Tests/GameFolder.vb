@@ -56,34 +56,4 @@ Public Module GameFolder
         Return db
     End Function
 
-    ''' <summary>
-    ''' The .big layout: "BIGF", the size, then big-endian the entry count and the header size, per entry
-    ''' big-endian offset and size and the name ending in a 0 byte, then the entries' bytes.
-    ''' </summary>
-    Sub WriteBig(big As String, entries As Dictionary(Of String, Byte()))
-        Dim header As Integer = 16 + entries.Keys.Sum(Function(n) 9 + n.Length)
-        Using w As New BinaryWriter(File.Create(big))
-            w.Write(Encoding.ASCII.GetBytes("BIGF"))
-            w.Write(header + entries.Values.Sum(Function(b) b.Length))
-            w.Write(BigEndian(entries.Count))
-            w.Write(BigEndian(header))
-            Dim offset As Integer = header
-            For Each e In entries
-                w.Write(BigEndian(offset))
-                w.Write(BigEndian(e.Value.Length))
-                w.Write(Encoding.ASCII.GetBytes(e.Key & vbNullChar))
-                offset += e.Value.Length
-            Next
-            For Each e In entries
-                w.Write(e.Value)
-            Next
-        End Using
-    End Sub
-
-    Private Function BigEndian(v As Integer) As Integer
-        Dim b() As Byte = BitConverter.GetBytes(v)
-        Array.Reverse(b)
-        Return BitConverter.ToInt32(b, 0)
-    End Function
-
 End Module

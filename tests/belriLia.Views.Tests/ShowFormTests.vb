@@ -41,12 +41,12 @@ Public Class ShowFormTests
     Public Sub ShowFormStepsASlideshowOfDdsRx3AndBigFiles()
         Dim folder As String = TempFolder()
         Dim dds As String = Path.Combine(folder, "ball.dds")
-        File.WriteAllBytes(dds, Views.Dds(4, 4))
+        File.WriteAllBytes(dds, GameFiles.Dds(4, 4))
         Dim rx3 As String = Path.Combine(folder, "kit.rx3")
-        File.WriteAllBytes(rx3, New Byte() {1, 2, 3}.Concat(Views.Dds(8, 8)).Concat(Views.Dds(6, 6)).ToArray())
+        File.WriteAllBytes(rx3, New Byte() {1, 2, 3}.Concat(GameFiles.Dds(8, 8)).Concat(GameFiles.Dds(6, 6)).ToArray())
         Dim big As String = Path.Combine(folder, "crests.big")
-        File.WriteAllBytes(big, Views.Big(New Dictionary(Of String, Byte()) From {
-            {"data/readme.txt", {65, 66}}, {"data/crest.dds", Views.Dds(2, 2)}, {"data/other.dds", Views.Dds(3, 3)}}))
+        File.WriteAllBytes(big, GameFiles.Big(New Dictionary(Of String, Byte()) From {
+            {"data/readme.txt", {65, 66}}, {"data/crest.dds", GameFiles.Dds(2, 2)}, {"data/other.dds", GameFiles.Dds(3, 3)}}))
         OnUi(
             Sub()
                 Dim owner As Form = Host(New Label)
