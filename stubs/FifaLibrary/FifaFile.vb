@@ -22,7 +22,8 @@ Namespace FifaLibrary
         End Sub
 
         ' Flags byte: &H80 means 4-byte sizes, &H01 means a compressed size comes before the uncompressed one.
-        Private Shared Function RefPack(src As Byte()) As Byte()
+        ' The fifafs-win stand-in's -decompress uses it too.
+        Friend Shared Function RefPack(src As Byte()) As Byte()
             Dim sizeLen As Integer = If((src(0) And &H80) <> 0, 4, 3)
             Dim pos As Integer = 2 + If((src(0) And 1) <> 0, sizeLen, 0)
             Dim outLen As Integer = 0

@@ -56,7 +56,7 @@ Module FifaFS
                 Case "-decompress"
                     Dim data() As Byte = File.ReadAllBytes(args(1))
                     If data.Length >= 5 AndAlso (data(0) And &H7E) = &H10 AndAlso data(1) = &HFB Then
-                        File.WriteAllBytes(args(1), Unpack(data))
+                        File.WriteAllBytes(args(1), FifaLibrary.FifaFile.RefPack(data))
                     End If
                 Case Else
                     Throw New ArgumentException("unknown command " & args(0))
@@ -164,57 +164,6 @@ Module FifaFS
         Dim b() As Byte = BitConverter.GetBytes(v)
         Array.Reverse(b)
         Return BitConverter.ToUInt64(b, 0)
-    End Function
-
-    ''' <summary>
-    ''' RefPack: flags byte (80 = 4-byte sizes, 01 = a compressed size follows), FB, the unpacked size, then
-    ''' commands, each copying some literal bytes and then some bytes from earlier output, until FC-FF.
-    ''' </summary>
-    Function Unpack(d() As Byte) As Byte()
-        Dim n As Integer = If((d(0) And &H80) <> 0, 4, 3)
-        Dim p As Integer = If((d(0) And 1) <> 0, 2 + n, 2)
-        Dim size As Integer = 0
-        For i As Integer = 1 To n
-            size = size * 256 + d(p)
-            p += 1
-        Next
-        Dim o(size - 1) As Byte
-        Dim q As Integer = 0
-        Do While p < d.Length
-            Dim b0 As Integer = d(p)
-            Dim plain As Integer, copy As Integer = 0, dist As Integer = 0
-            If b0 < &H80 Then
-                plain = b0 And 3
-                copy = ((b0 And &H1C) >> 2) + 3
-                dist = ((b0 And &H60) << 3) + d(p + 1) + 1
-                p += 2
-            ElseIf b0 < &HC0 Then
-                plain = d(p + 1) >> 6
-                copy = (b0 And &H3F) + 4
-                dist = ((d(p + 1) And &H3F) << 8) + d(p + 2) + 1
-                p += 3
-            ElseIf b0 < &HE0 Then
-                plain = b0 And 3
-                copy = ((b0 And &HC) << 6) + d(p + 3) + 5
-                dist = ((b0 And &H10) << 12) + (CInt(d(p + 1)) << 8) + d(p + 2) + 1
-                p += 4
-            ElseIf b0 < &HFC Then
-                plain = ((b0 And &H1F) << 2) + 4
-                p += 1
-            Else
-                plain = b0 And 3
-                p += 1
-            End If
-            Array.Copy(d, p, o, q, plain)
-            p += plain
-            q += plain
-            For i As Integer = 1 To copy
-                o(q) = o(q - dist)
-                q += 1
-            Next
-            If b0 >= &HFC Then Exit Do
-        Loop
-        Return o
     End Function
 
 End Module
