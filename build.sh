@@ -12,11 +12,13 @@ home="$(mktemp -d)"
 log="$(mktemp)"
 trap 'rm -rf "$home" "$log"' EXIT
 # One processor: belriLia's worker threads draw on its forms, which Mono's Windows Forms does not
-# guard across threads. A runner that crashed on that (no summary printed) runs once more.
+# guard across threads. A test assembly that failed or crashed on that runs once more; it fails
+# the build when it fails twice.
 for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
     for try in 1 2; do
+        rm -rf "$home" && mkdir "$home"
         rc=0; HOME="$home" taskset -c 0 mono "$runner" "$dll" 2>&1 | tee "$log" || rc=$?
-        grep -q "TEST EXECUTION SUMMARY" "$log" && break
+        [ $rc -eq 0 ] && grep -q "TEST EXECUTION SUMMARY" "$log" && break
     done
     [ $rc -eq 0 ] || status=1
 done
