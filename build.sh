@@ -7,8 +7,9 @@ export PATH="$PWD/stubs/bin:$PATH"
 dotnet build All.slnx -nologo -v q
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 status=0
-# The tests make the program's folders under <home>/Documents: they get a home of their own.
-home="$(mktemp -d)"
+# The tests make the program's folders under <home>/Documents: they get a home of their own, with no
+# dot in its name (ObleVia finds a .big by replacing ".bh" anywhere in the index's path).
+home="$(mktemp -d -t home-XXXXXXXX)"
 log="$(mktemp)"
 trap 'rm -rf "$home" "$log"' EXIT
 # One processor: belriLia's worker threads draw on its forms, which Mono's Windows Forms does not

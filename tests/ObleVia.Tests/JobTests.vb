@@ -36,7 +36,7 @@ Public Class JobTests
     ' Writes <name>.big with the entries and <name>.bh with their checks; the .bh becomes Form1's path.
     Function Index(name As String, entries As String(), checks As Boolean()) As String
         Dim bhfile = Data & "\" & name & ".bh"
-        WriteBig(bhfile.Replace(".bh", ".big"), entries)
+        WriteBig(Data & "\" & name & ".big", entries)
         WriteBh(bhfile, entries, checks)
         GetType(Form1).GetField("path", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(F, bhfile)
         Return bhfile
