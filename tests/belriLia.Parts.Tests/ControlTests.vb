@@ -1,11 +1,4 @@
-Imports System.Reflection
-
 Public Class ControlTests
-
-    ''' <summary>Calls a protected On... member of the control, as Windows Forms does for a user's action.</summary>
-    Private Shared Sub Raise(ByVal c As Control, ByVal name As String, ByVal e As EventArgs)
-        c.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
-    End Sub
 
     ''' <summary>Shows the controls on a form, runs the check on the UI thread and closes the form.</summary>
     Private Shared Sub OnForm(ByVal check As Action, ParamArray controls As Control())
