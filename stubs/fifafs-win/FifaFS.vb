@@ -82,24 +82,14 @@ Module FifaFS
     End Function
 
     ''' <summary>
-    ''' Header as BhClass.BigEinlesen reads it: 8 bytes (magic, size), count and header size big-endian, then per
-    ''' entry offset and size big-endian and the name ending in a 0 byte. UncSize is the 24-bit size after 10 FB.
+    ''' The archive's entries as FifaLibrary's FifaBigFile.ReadIndex reads the header (BhClass.BigEinlesen's layout),
+    ''' each with its name hash; UncSize is the 24-bit size after 10 FB.
     ''' </summary>
     Function ReadBig(big As String, Optional ByRef headerEnd As Long = 0) As List(Of Entry)
         Dim entries As New List(Of Entry)
         Using r As New BinaryReader(File.OpenRead(big))
-            r.ReadInt64()
-            Dim count As Integer = BE(r.ReadInt32())
-            r.ReadInt32()
-            For i As Integer = 1 To count
-                Dim e As New Entry With {.Offset = BE(r.ReadInt32()), .Size = BE(r.ReadInt32())}
-                Dim b As Byte = r.ReadByte()
-                Do While b <> 0
-                    e.Name &= ChrW(b)
-                    b = r.ReadByte()
-                Loop
-                e.Hash = NameHash(e.Name)
-                entries.Add(e)
+            For Each b As FifaLibrary.FifaBigFile.BigEntry In FifaLibrary.FifaBigFile.ReadIndex(r.BaseStream)
+                entries.Add(New Entry With {.Offset = b.Offset, .Size = b.Size, .Name = b.Name, .Hash = NameHash(b.Name)})
             Next
             headerEnd = r.BaseStream.Position
             For Each e As Entry In entries
