@@ -300,7 +300,7 @@ Public Class FifaTeam
             kTXTFile.Path = Path
             kTXTFile.FileName = FileName
             kTXTFile.EncodingSet = "unicode"
-            kTXTFile.LoadTable()
+            If Not kTXTFile.LoadTable() Then Return False
             Dim kView As New DataView(kTXTFile.Table)
             For Each kRowV As DataRowView In kView
                 If InStr(MainName, kRowV("i68name")) Then

@@ -63,14 +63,12 @@ Public Class TXTFile
 	Public Function LoadTable() As Boolean
 		Select Case EncodingSet
 			Case "Ansi", "ansi", "ANSI", "PlainText"
-				ReadANSITable()
+				Return ReadANSITable() IsNot Nothing
 			Case "Unicode", "unicode", "UNICODE", "UTF8", "UTF8Encoding"
-				ReadUnicodeTable()
+				Return ReadUnicodeTable() IsNot Nothing
 			Case Else
-				ReadANSITable()
+				Return ReadANSITable() IsNot Nothing
 		End Select
-		If Table IsNot Nothing Then Return True
-		Return False
 	End Function
 
 	''' <summary>

@@ -861,7 +861,6 @@ Public Module i68Functions
         'Remove all numbers from 0 to 9 into the String
         For counter = 0 To 9
 
-            If Val(str) = 0 Then Exit For
             counterString = counter
             str = str.Replace(counterString, "")
 
@@ -922,7 +921,7 @@ Public Module i68Functions
 
 
     End Function
-    Public Function GetOSRunningMode() As Int32
+    Public Function GetOSRunningMode() As String
         If IntPtr.Size = 8 Then
             Return "64b"
         Else

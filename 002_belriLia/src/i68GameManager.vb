@@ -937,7 +937,7 @@ Public Class i68GameManager
                 .Path = Path
                 .FileName = "Teamkits.txt"
                 .EncodingSet = "unicode"
-                .LoadTable()
+                If Not .LoadTable() Then Return False
                 For Each TypeRow As DataRow In .Table.Rows()
                     For Each t As FifaTeam In Teams
                         If t.ID = TypeRow(22) Then

@@ -533,6 +533,7 @@ Public Class i68PlayerSelector
         ' InitializeComponent sets SearchingList to Nothing, so the searchers are connected to
         ' their list boxes only after it has run.
         CustomizeLayout()
+        ShowButtonsPanel()
         playersearcher.SearchingList = playerbox
         teamsearcher.SearchingList = teambox
     End Sub

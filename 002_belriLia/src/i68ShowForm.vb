@@ -299,6 +299,9 @@ Public Class i68ShowForm
     Public Property CurrentFileTexturesIndex As Integer
     Public Property Image As Bitmap
     Public Sub ShowFile()
+        Me.textbox.Visible = False
+        Me.webbox.Visible = False
+        Me.picbox.Visible = False
         Select Case Me.CurrentMode
             Case InfoModes.Text
                 Me.textbox.LoadFile(Me.CurrentFileName, RichTextBoxStreamType.PlainText)

@@ -36,6 +36,7 @@ Public Class ReaderTests
         Assert.Equal("5" & vbTab & "Roma" & vbTab & "a" & vbTab & "b", t.SearchStringLine("Roma"))
         Assert.Null(t.SearchStringLine("Milan"))
         Assert.Equal(2, t.SearchStringLines("m").Count)
+        Assert.False(New TXTFile With {.Path = d, .FileName = "none.txt", .EncodingSet = "unicode"}.LoadTable())
     End Sub
 
     <Fact>

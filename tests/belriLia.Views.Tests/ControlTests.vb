@@ -22,6 +22,7 @@ Public Class ControlTests
                 selector.SelectTeam("Inter")
                 Assert.Equal("Inter", selector.SelectedTeam.MainName)
 
+                Assert.Equal({True, False, False}, {"pnlButtons0", "pnlButtons1", "pnlButtons2"}.Select(Function(n) Part(Of Panel)(selector, n).Visible))
                 Part(Of i68TrackBar)(selector, "tbButtons").Value = 2
                 Assert.True(Part(Of Panel)(selector, "pnlButtons2").Visible)
                 Assert.False(Part(Of Panel)(selector, "pnlButtons0").Visible)

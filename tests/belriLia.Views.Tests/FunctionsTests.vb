@@ -61,6 +61,7 @@ Public Class FunctionsTests
         Assert.Equal(Color.FromArgb(0, 128, 0), i68Functions.ConvertStringtoRGBColor("128000"))
         Assert.Equal({12, 345}, i68Functions.FindNumbersintheString("ab12cd345"))
         Assert.Equal("Kits", i68Functions.RemoveNumbersintheString("2013Kits1"))
+        Assert.Equal("Fifa", i68Functions.RemoveNumbersintheString("Fifa13"))
         Dim list As New ListBox
         list.Items.AddRange({"Rossi", "Totti", "Rossini"})
         Dim index As Integer = 1
@@ -71,6 +72,7 @@ Public Class FunctionsTests
         Assert.Equal("Unknown OS", i68Functions.GetOSVersion())
         Environment.SetEnvironmentVariable("PROCESSOR_ARCHITECTURE", "AMD64")
         Assert.Equal("64b", i68Functions.GetOSArchitectureLegacy())
+        Assert.Equal(If(Environment.Is64BitProcess, "64b", "32b"), i68Functions.GetOSRunningMode())
 
         Dim tree As String = "SOFTWARE\belriLia Views Tests\FIFA 13"
         Using key As RegistryKey = Registry.LocalMachine.CreateSubKey(tree)

@@ -38,8 +38,10 @@ Public Class ShowFormTests
     End Sub
 
     <Fact>
-    Public Sub ShowFormStepsASlideshowOfDdsRx3AndBigFiles()
+    Public Sub ShowFormStepsASlideshowOfDdsRx3BigAndTextFiles()
         Dim folder As String = TempFolder()
+        Dim text As String = Path.Combine(folder, "readme.txt")
+        File.WriteAllText(text, "slides")
         Dim dds As String = Path.Combine(folder, "ball.dds")
         File.WriteAllBytes(dds, GameFiles.Dds(4, 4))
         Dim rx3 As String = Path.Combine(folder, "kit.rx3")
@@ -50,7 +52,7 @@ Public Class ShowFormTests
         OnUi(
             Sub()
                 Dim owner As Form = Host(New Label)
-                Dim viewer As New i68ShowForm With {.FileList = {dds, rx3, big}.Select(AddressOf Patch).ToList()}
+                Dim viewer As New i68ShowForm With {.FileList = {dds, rx3, big, text}.Select(AddressOf Patch).ToList()}
                 Dim pic As PictureBox = Part(Of PictureBox)(viewer, "picbox")
                 Dim widths As New List(Of Integer)
                 AddHandler pic.BackgroundImageChanged, Sub() widths.Add(pic.BackgroundImage.Width)
@@ -59,6 +61,9 @@ Public Class ShowFormTests
                 Assert.True(viewer.AutoShowEnabled)
                 Assert.True(WaitFor(Function() widths.Count >= 5))
                 Assert.Equal({4, 8, 6, 2, 4}, widths.Take(5))
+                Assert.True(WaitFor(Function() viewer.CurrentFileIndex = 3))
+                Assert.False(pic.Visible)
+                Assert.True(Part(Of RichTextBox)(viewer, "textbox").Visible)
                 viewer.ExitForm()
                 owner.Close()
             End Sub)
