@@ -16,7 +16,7 @@ Public Class Form1
     Dim bh As BhClass
     Dim path As Object
     Dim zuruecksetzen As Boolean
-    Dim lastindex As Integer
+    Dim lastindex As Integer = -1
     '--------------------------------------Windows-----------------------------------------------
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles Me.Load
         If Math.Round(DateTime.Now.Ticks * 0.0000001) > Math.Round(ablaufdatum.Ticks * 0.0000001) Then
@@ -50,7 +50,7 @@ Public Class Form1
         Try
             Dim pfad As String = inetReadFile("http://update.example/" & debugname & "/updater.txt")
             MsgBox("Es wird nun ein Update ausgefügt.")
-            Process.Start("cmd.exe /k TASKKILL /F /IM " & debugname & ".exe")
+            Process.Start("cmd.exe", "/k TASKKILL /F /IM " & debugname & ".exe")
             Try
                 DateiHerunterladen(pfad, debugname & ".tar.7z", bh.fifacmnpfad & "\MyMELVIFENTemp")
                 DateiHerunterladen(Replace(pfad, "updater", "") & "dll", "System.Data.SQLite.dll", bh.fifacmnpfad & "\MyMELVIFENTemp")

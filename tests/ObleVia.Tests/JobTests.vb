@@ -102,9 +102,11 @@ Public Class JobTests
         Assert.Equal({0, 1}, F.filelistbox.CheckedIndices.Cast(Of Integer)())
         Run("orderbynamebutton_Click")
         Assert.Equal({"a", "b", "c"}, F.filelistbox.Items.Cast(Of String)())
+        F.filelistbox.SelectedIndex = 0
+        Run("filelistbox_Click")
         F.filelistbox.SelectedIndex = 2
         Run("filelistbox_Click")
-        Assert.Equal({1}, F.filelistbox.CheckedIndices.Cast(Of Integer)())
+        Assert.Equal({0, 1}, F.filelistbox.CheckedIndices.Cast(Of Integer)())
     End Sub
 
     <Fact>
