@@ -65,7 +65,8 @@ Imports System.ComponentModel
     End Sub
     Private Sub SetDefaultControlStyles()
         ' Create optimized double-buffered control
-        SetStyle(ControlStyles.DoubleBuffer, True)
+        ' Not under Mono: it paints the back buffer over what is drawn through the handle.
+        SetStyle(ControlStyles.DoubleBuffer, Type.GetType("Mono.Runtime") Is Nothing)
         SetStyle(ControlStyles.AllPaintingInWmPaint, False)
         ' Repaint on resize so the border moves to the new edges.
         SetStyle(ControlStyles.ResizeRedraw, True)

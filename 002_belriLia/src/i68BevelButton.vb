@@ -250,7 +250,8 @@ Public Class i68BevelButton
 
     Private Sub SetDefaultControlStyles()
         'set control styles - define the way this control is gonna behave
-        Me.SetStyle(ControlStyles.DoubleBuffer, True)
+        ' Not under Mono: it paints the back buffer over what is drawn through the handle.
+        Me.SetStyle(ControlStyles.DoubleBuffer, Type.GetType("Mono.Runtime") Is Nothing)
         Me.SetStyle(ControlStyles.AllPaintingInWmPaint, False)
         ' The border depends on the full client size, so the whole control is repainted on every
         ' resize.

@@ -319,7 +319,8 @@ Public Class i68BevelOptionButton
 
     Private Sub SetDefaultControlStyles()
         'set control styles - define the way this control is gonna behave
-        Me.SetStyle(ControlStyles.DoubleBuffer, True)
+        ' Not under Mono: it paints the back buffer over what is drawn through the handle.
+        Me.SetStyle(ControlStyles.DoubleBuffer, Type.GetType("Mono.Runtime") Is Nothing)
         Me.SetStyle(ControlStyles.AllPaintingInWmPaint, False)
         Me.SetStyle(ControlStyles.ResizeRedraw, True)
         Me.SetStyle(ControlStyles.UserPaint, True)

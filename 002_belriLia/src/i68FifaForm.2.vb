@@ -669,10 +669,9 @@ Partial Public Class i68FifaForm
             tmpDialog.ShowNewFolderButton = False
             tmpDialog.Description = outString
             If tmpDialog.ShowDialog = DialogResult.OK Then
-                tmpString = IO.Path.GetFullPath(tmpDialog.SelectedPath).ToLower
-                tmpString = tmpString & "\game\data0.big"
-                ' The folder is accepted only if it contains game\data0.big. The lowercased
-                ' copy is used for this check only, and GamePath keeps the path as selected.
+                tmpString = IO.Path.GetFullPath(tmpDialog.SelectedPath)
+                tmpString = tmpString & "\Game\data0.big"
+                ' The folder is accepted only if it contains Game\data0.big.
                 If System.IO.File.Exists(tmpString) Then
                     Dim tmpNumberArray() As Integer = FindNumbersintheString(tmpDialog.SelectedPath).ToArray
                     Dim tmpNumber As Integer = tmpNumberArray(0)

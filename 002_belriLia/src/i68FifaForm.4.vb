@@ -392,7 +392,7 @@ GoOut:
                 programFolderContent = i68Functions.CreateFolderFilesList(Manager.ServicePath, ".*")
 
                 For Each aFile As String In programFolderContent
-                    If Not (Microsoft.VisualBasic.Left(Path.GetFileName(aFile), 3) = "lanvinor" And Path.GetExtension(aFile) = ".ini") Then
+                    If Not (Microsoft.VisualBasic.Left(Path.GetFileName(aFile), 8) = "lanvinor" And Path.GetExtension(aFile) = ".ini") Then
                         File.Delete(aFile)
                     End If
                 Next

@@ -211,6 +211,7 @@ Partial Public Class i68FifaForm
                             dbcmdr.ScanCommandFile(PF.FileInfo.FullName)
                         Case ".dbxls"
                     End Select
+                    IsDatabaseChanged = True
                 Else
                     WriteLogLine(PF.FileName & ": " & skippingCommands)
                 End If

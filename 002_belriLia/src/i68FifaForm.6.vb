@@ -340,6 +340,7 @@ Partial Public Class i68FifaForm
 
             ' The selection flag is looked up by cYear and not by the file's name.
             If Not isBHSelected(cYear) Then
+                cYear += 1
                 Continue For
             End If
 
@@ -357,6 +358,7 @@ Partial Public Class i68FifaForm
                 isWorkInterrupted = True
                 Exit For
             End If
+            cYear += 1
         Next
 
         WriteLogLine("***************************")

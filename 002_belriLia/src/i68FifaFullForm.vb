@@ -175,6 +175,7 @@ Public Class i68FifaFullForm
     ''' pending changes. Action needs only Waiting.
     ''' </summary>
     Public Overrides Sub SetControls()
+        MyBase.SetControls()
         Select Case Me.CurrentStatus
             Case FormStatusModes.Waiting
                 If Not isWorkCompleted Then

@@ -42,6 +42,8 @@ Public Class ModFileTests
         Assert.True(File.Exists(m.BackupPath & "/fifa_ng_db.db"))
         Assert.Equal("-- x" & vbLf, File.ReadAllText(m.BackupPath & "/x.lua"))
 
+        Assert.True(form.btnDBUpdate.Enabled)
+
         RunExampleJob(form, 2)
         Assert.False(File.Exists(game & KitEntry))
         Assert.Equal("-- y before", File.ReadAllText(game & LooseLuaEntry))
@@ -54,9 +56,14 @@ Public Class ModFileTests
         Dim bh As String = GameFolder & "/Game/data0.bh"
         File.Copy(bh, PrgData & "/FifaFiles/data0.bh")
 
+        For Each other As String In {"data1.bh", "data2.bh"}
+            File.WriteAllBytes(GameFolder & "/Game/" & other, {1})
+            File.WriteAllBytes(PrgData & "/FifaFiles/" & other, {2})
+        Next
         m.DeleteFileReference(0, KitEntry)
         RunExampleJob(form, 3)
-        Assert.DoesNotContain(0UL, BhHashes(bh))
+        ' The default selection takes the first two indexes in the folder's order: the restore counts them.
+        Assert.Equal({True, True, False}, Directory.GetFiles(GameFolder & "/Game", "*.bh").Select(Function(f) File.ReadAllBytes(f).SequenceEqual(File.ReadAllBytes(PrgData & "/FifaFiles/" & Path.GetFileName(f)))))
         Assert.True(File.Exists(GameFolder & "/Game/data0.lanvinor"))
 
         m.DeleteFileReference(0, KitEntry)

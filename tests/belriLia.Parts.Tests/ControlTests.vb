@@ -20,6 +20,17 @@ Public Class ControlTests
         End Using
     End Function
 
+    ''' <summary>The control's pixels as the screen shows them after a paint (it draws through its window handle).</summary>
+    Private Shared Function OnScreen(ByVal c As Control) As List(Of Integer)
+        c.Refresh()
+        Threading.Thread.Sleep(100)
+        Dim r As Rectangle = c.RectangleToScreen(c.ClientRectangle)
+        Using shot As New Bitmap(r.Width, r.Height), g As Graphics = Graphics.FromImage(shot)
+            g.CopyFromScreen(r.Location, Point.Empty, r.Size)
+            Return (From x In Enumerable.Range(0, r.Width) From y In Enumerable.Range(0, r.Height) Select shot.GetPixel(x, y).ToArgb()).ToList()
+        End Using
+    End Function
+
     <Fact>
     Public Sub BevelBarClampsAutoIncrementsAndRaisesLogButtonClick()
         Dim bar As New i68BevelBar
@@ -52,6 +63,8 @@ Public Class ControlTests
         Dim button As New i68BevelButton With {.Text = "Go", .BackColor = Color.RoyalBlue, .ForeColor = Color.White}
         Dim toggle As New i68BevelOptionButton With {.Text = "Kit", .Left = 200, .SelectedBackColor = Color.Gold, .UnselectedBackColor = Color.Silver, .IsMouseActive = True}
         OnForm(Sub()
+                   Assert.Contains(Color.White.ToArgb(), OnScreen(button))
+                   Assert.True(OnScreen(toggle).Distinct().Count() > 1)
                    Dim clicks As Integer = 0
                    AddHandler button.Click, Sub() clicks += 1
                    Click(button)
@@ -119,6 +132,7 @@ Public Class ControlTests
                    box.BorderSize = 12
                    Assert.Equal(Color.Navy, box.BorderColor)
                    Assert.Equal(2.0F, box.BorderSize)
+                   Assert.True(OnScreen(box).Distinct().Count() > 1)
                End Sub, label, shadow, active, box)
     End Sub
 

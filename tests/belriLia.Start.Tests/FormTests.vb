@@ -63,6 +63,7 @@ Public Class FormTests
 
     Shared Sub GoScenario()
         Started()
+        ExampleRun.OnForm(Sub() Assert.True(ExampleRun.Program.Controls.GetChildIndex(ExampleRun.Program.cbJobs) < ExampleRun.Program.Controls.GetChildIndex(ExampleRun.Program.bbBar)))
         Dim bh As String = Path.Combine(ExampleRun.Game, "Game/data0.bh")
         File.WriteAllBytes(bh, {})
         ExampleRun.OnForm(Sub() ExampleRun.Program.cbJobs.SelectedIndex = 4)

@@ -6,12 +6,17 @@ Public Class StartTests
 
     <Fact>
     Public Sub StartReachesWaitingWithLogListingAndDatabase()
+        Directory.CreateDirectory(ExampleRun.ServiceFolder)
+        File.WriteAllText(Path.Combine(ExampleRun.ServiceFolder, "lanvinorKept.ini"), "")
         ExampleRun.Run(NewGameFolder(), AddressOf StartScenario)
     End Sub
 
     Shared Sub StartScenario()
         Assert.Equal("Unsupported SO.", ExampleRun.Answer(DialogResult.Yes))
         ExampleRun.WaitForWaiting()
+        Dim kept As String = Path.Combine(ExampleRun.ServiceFolder, "lanvinorKept.ini")
+        Assert.True(File.Exists(kept), "the start's clearing keeps lanvinor*.ini")
+        File.Delete(kept)
         Dim log() As String = File.ReadAllLines(Path.Combine(ExampleRun.ServiceFolder, "belriLiaExample.log"))
         Assert.EndsWith(": begin", log(0))
         Assert.Contains("Application successfully initialized.", log)
@@ -47,6 +52,31 @@ Public Class StartTests
         Assert.Equal(ExampleRun.Game, i68GameManager.GamePath)
         Dim settings As New INIFile With {.FileName = Path.Combine(ExampleRun.ServiceFolder, "belriLiaExample.ini"), .SectionName = "Settings", .KeyName = "DefaultPath"}
         Assert.Equal("None", settings.ReadKey)
+    End Sub
+
+    ''' <summary>A first start that finds no game: the user picks the game folder in the browse dialog.</summary>
+    <Fact>
+    Public Sub FirstStartTakesTheBrowsedGameFolder()
+        Dim game As String = NewGameFolder()
+        ' No digit before "FIFA 13": the browse route takes the path's first number for the game version.
+        Dim chosen As String = Path.Combine(Path.GetTempPath, String.Concat(Guid.NewGuid.ToString("N").Select(Function(c) If(Char.IsDigit(c), ChrW(AscW(c) + 49), c))), "FIFA 13")
+        Directory.Move(Path.GetDirectoryName(game), Path.GetDirectoryName(chosen))
+        ExampleRun.Run(chosen, AddressOf BrowseScenario, False)
+    End Sub
+
+    Shared Sub BrowseScenario()
+        ExampleRun.Answer(DialogResult.Yes)
+        ExampleRun.Answer(DialogResult.Yes)
+        ExampleRun.Answer(DialogResult.OK)
+        Dim box As Form = Nothing
+        ExampleRun.WaitFor(Function()
+                               box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) TypeOf f.GetType.GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f) Is FolderBrowserDialog)
+                               Return box IsNot Nothing
+                           End Function, "the browse dialog")
+        CType(box.GetType.GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box), FolderBrowserDialog).SelectedPath = ExampleRun.Game
+        box.Invoke(Sub() box.DialogResult = DialogResult.OK)
+        ExampleRun.WaitForWaiting()
+        Assert.Equal(ExampleRun.Game, i68GameManager.GamePath)
     End Sub
 
     <Fact>
