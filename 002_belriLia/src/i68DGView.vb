@@ -594,11 +594,11 @@ Public Class i68DGView
 
     Private Sub i68DGView_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles Me.DataError
 
-        Dim cDataDescription As String = _ColumnsDataDescription(sender.currentcelladdress.y)
+        Dim cDataDescription As String = _ColumnsDataDescription(sender.currentcelladdress.x)
 
         On Error GoTo ErrorHandler
 
-        Select Case _ColumnsDataDescription(sender.currentcelladdress.y)
+        Select Case _ColumnsDataDescription(sender.currentcelladdress.x)
             Case "Byte", "Int16", "Int32", "Double", "Float"
                 Stop
             Case Else

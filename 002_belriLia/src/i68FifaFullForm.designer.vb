@@ -104,7 +104,7 @@ Partial Class i68FifaFullForm
         Me.btnMinimize.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.btnMinimize.Font = New System.Drawing.Font("Arial Rounded MT Bold", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.btnMinimize.ForeColor = System.Drawing.Color.SkyBlue
-        Me.btnMinimize.Location = New System.Drawing.Point(1330, 5)
+        Me.btnMinimize.Location = New System.Drawing.Point(1006, 5)
         Me.btnMinimize.Name = "btnMinimize"
         Me.btnMinimize.Size = New System.Drawing.Size(22, 16)
         Me.btnMinimize.TabIndex = 44

@@ -64,6 +64,7 @@ Public Class FormTests
     Shared Sub GoScenario()
         Started()
         ExampleRun.OnForm(Sub() Assert.True(ExampleRun.Program.Controls.GetChildIndex(ExampleRun.Program.cbJobs) < ExampleRun.Program.Controls.GetChildIndex(ExampleRun.Program.bbBar)))
+        ExampleRun.OnForm(Sub() Assert.True(ExampleRun.Program.ClientRectangle.Contains(ExampleRun.Program.btnMinimize.Bounds)))
         Dim bh As String = Path.Combine(ExampleRun.Game, "Game/data0.bh")
         File.WriteAllBytes(bh, {})
         ExampleRun.OnForm(Sub() ExampleRun.Program.cbJobs.SelectedIndex = 4)

@@ -38,6 +38,17 @@ Public Class GridTests
                 grid.CurrentCell = grid.Rows(1).Cells(1)
                 grid.PasteSelection()
                 Assert.Equal({"70", "Milan"}, {ds.Tables(0).Rows(1)(1), ds.Tables(0).Rows(1)(2)})
+
+                ' a wrong value in a row past the column count: the handler looks up the column
+                For i As Integer = 4 To 10
+                    ds.Tables(0).Rows.Add(i, "60", "Team" & i, "5", "1")
+                Next
+                Application.DoEvents()
+                grid.CurrentCell = grid.Rows(8).Cells(0)
+                grid.BeginEdit(True)
+                grid.EditingControl.Text = "abc"
+                grid.EndEdit()
+                Assert.Equal(9, ds.Tables(0).Rows(8)("teamid"))
                 form.Close()
             End Sub)
     End Sub
