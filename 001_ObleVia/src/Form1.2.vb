@@ -30,7 +30,7 @@ Public Class Form1
                 fifapfadlabel.Text = bh.fifapfad
                 'Update
                 Dim version As String = inetReadFile("http://update.example/" & debugname & "/version.txt")
-                If version.Length > 2 And version.Length < 20 And version <> "0" And version <> "" And version <> "0.0" Then
+                If version.Length > 2 And version.Length < 20 And version <> "0" And version <> "" And version <> "0.0" And version.Trim() <> programmversion Then
                     updatemethode()
                 End If
                 ' ENDE
@@ -194,6 +194,8 @@ Public Class Form1
             Me.Cursor = Cursors.Default
             BhButtonStatus(True)
         Catch
+            Me.Cursor = Cursors.Default
+            BhButtonStatus(True)
         End Try
     End Sub
     Private Sub savestatusbutton_Click(sender As Object, e As EventArgs) Handles savestatusbutton.Click
@@ -303,7 +305,7 @@ Public Class Form1
 
         If Len(S) > 0 Then S = S.Substring(0, Len(S) - 2)
 
-        Dim aufteilung() As String = Split(S, ", ")
+        Dim aufteilung() As String = S.Split({", "}, StringSplitOptions.RemoveEmptyEntries)
 
         With Liste
             .Items.Clear()

@@ -57,6 +57,9 @@ Public Class JobTests
         Run("BhLaden", Index("ov_a", {"data/a.bin", "data/b.bin"}, {True, False}))
         Assert.Equal({"data/a.bin", "data/b.bin"}, F.filelistbox.Items.Cast(Of String)())
         Assert.Equal({0}, F.filelistbox.CheckedIndices.Cast(Of Integer)())
+        Run("BhLaden", Data & "\missing.bh") ' a failed load gives the buttons and the cursor back
+        Assert.True(F.BigListBox.Enabled AndAlso F.orderbytickedbutton.Enabled)
+        Assert.Equal(Cursors.Default, F.Cursor)
     End Sub
 
     <Fact>
@@ -96,6 +99,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub SortsByCheckOrByNameAndAClickToggles()
+        Run("orderbytickedbutton_Click") ' an empty list
         F.filelistbox.Items.Add("c", True) : F.filelistbox.Items.Add("a", False) : F.filelistbox.Items.Add("b", True)
         Run("orderbytickedbutton_Click")
         Assert.Equal({"c", "b", "a"}, F.filelistbox.Items.Cast(Of String)())
