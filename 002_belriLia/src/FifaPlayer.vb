@@ -151,7 +151,8 @@ Public Class FifaPlayer
     End Function
 
     ''' <summary>
-    ''' Writes TeamLinks back to the link rows, pairing them by position in artificialkey order.
+    ''' Writes TeamLinks back to the link rows other than the national and world team ones, pairing them by position in
+    ''' artificialkey order.
     ''' Returns False on any exception, for example when there are more rows than TeamLinks entries.
     ''' </summary>
     Public Function UpdateJerseyNumber() As Boolean
@@ -165,6 +166,7 @@ Public Class FifaPlayer
 
                 Dim index As Integer = 0
                 For Each LinkEntry As DataRowView In LinkView
+                    If LinkEntry("teamid") = NationalTeamID Or LinkEntry("teamid") = 111072 Then Continue For
                     TeamLinks(index).SaveData(LinkEntry)
                     index += 1
                 Next
@@ -189,6 +191,7 @@ Public Class FifaPlayer
 
                 Dim index As Integer = 0
                 For Each LinkEntry As DataRowView In LinkView
+                    If LinkEntry("teamid") = NationalTeamID Or LinkEntry("teamid") = 111072 Then Continue For
                     TeamLinks(index).SaveData(LinkEntry)
                     index += 1
                 Next

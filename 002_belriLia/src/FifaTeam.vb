@@ -125,6 +125,7 @@ Public Class FifaTeam
             Return kDDSFile.GetBitmap()
         Else
             Dim kFile As FifaFile = i68GameManager.Fat.GetArchivedFile(DDSFileName)
+            If kFile Is Nothing Then Return Nothing
             Dim kDDSFile As New DdsFile(kFile)
             Return kDDSFile.GetBitmap()
         End If
@@ -183,7 +184,8 @@ Public Class FifaTeam
     Function GetPlayersList() As Boolean
         Try
 
-            ' Only the counts are reset here. Slots filled by an earlier call stay in Players.
+            ' The slots and counts start empty, so a player who left the squad is not kept.
+            Players = New FifaPlayer(99) {}
             PlayersCount = 0
             GoaliesCount = 0
             Dim kView As New DataView(i68GameManager.Database.Tables("teamplayerlinks"))
@@ -194,8 +196,8 @@ Public Class FifaTeam
 
             For Each kRowV As DataRowView In kView
                 ' Jersey number is the array slot, so it must lie in 0 to 99, otherwise the
-                ' exception ends the load and returns False. Slots already filled stay as they
-                ' are. Two rows with the same number leave only the later player but count both.
+                ' exception ends the load and returns False. Two rows with the same number leave
+                ' only the later player but count both.
                 Players(kRowV("jerseynumber")) = New FifaPlayer
                 Players(kRowV("jerseynumber")).CurrentJerseyNumber = kRowV("jerseynumber")
                 Players(kRowV("jerseynumber")).CurrentPosition = kRowV("position")

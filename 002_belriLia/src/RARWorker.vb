@@ -26,7 +26,7 @@ Public Class RARWorker
 
         Try
 
-            Command = "e " & WorkingArchive & " " & FileName
+            Command = "e """ & WorkingArchive & """ """ & FileName & """"
 
             ' Nothing falls back to the startup folder, which is where rar.exe is copied from.
             If IsNothing(ProgramPath) Then
@@ -68,7 +68,7 @@ Public Class RARWorker
 
             ' "-o+" overwrites existing files without asking, which matters because the hidden
             ' window leaves no way to answer a prompt.
-            Command = "x -ep2 -o+ " & WorkingArchive
+            Command = "x -ep2 -o+ """ & WorkingArchive & """"
 
 
             If IsNothing(ProgramPath) Then
@@ -104,7 +104,7 @@ Public Class RARWorker
 
         Try
 
-            Command = "l -logf=filelist.txt " & WorkingArchive
+            Command = "l -logf=filelist.txt """ & WorkingArchive & """"
 
 
             If IsNothing(ProgramPath) Then

@@ -328,7 +328,7 @@ Public Class TXTFile
 	''' makes the rename fail and the method return Nothing.
 	''' </summary>
 	Public Function ReadUnicodeTable() As DataTable
-		Dim lastPos As Integer
+		Dim lastPos As Integer = -1
 		Try
 			If IO.File.Exists(Path & "\" & FileName) = False Then Return Nothing
 

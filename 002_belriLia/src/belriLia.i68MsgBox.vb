@@ -344,6 +344,7 @@ Public Class i68MsgBox
 
         g.FillPath(brush, path)
         brush.Dispose()
+        path.Dispose()
     End Sub
 
     'DrawBorder

@@ -288,7 +288,7 @@ Public Class i68BevelBar
 
             trdBar.Abort()
         Catch ex As Exception
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
         End Try
     End Sub
 

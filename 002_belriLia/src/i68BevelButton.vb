@@ -123,7 +123,7 @@ Public Class i68BevelButton
     End Property
 
     <Category("Appearance")> _
-    <DefaultValue(GetType(Color), "WindowFrame")> _
+    <DefaultValue(GetType(Color), "SkyBlue")> _
     <Description("The color used when mouse is over the control.")> _
     Property HoverColor() As Color
         Get
@@ -194,9 +194,13 @@ Public Class i68BevelButton
         ' The handler runs synchronously inside this call, so the click returns only after the
         ' pressed flash has ended.
         RaiseEvent RaisedTimerEnabled()
-        ' Click handlers may change BackColor. While the pointer stays over the control, the hover
-        ' colour is put back.
-        If IsMouseActive = True And IsMouseOn = True Then BackColor = HoverColor
+        ' Click handlers may change BackColor. While the pointer stays over the enabled control,
+        ' the hover colour and its bevel colours are put back, as on mouse enter.
+        If Enabled = True And IsMouseActive = True And IsMouseOn = True Then
+            BackColor = HoverColor
+            LightColor = ControlPaint.Light(HoverColor, 0.42)
+            DarkColor = ControlPaint.Dark(HoverColor, 0.62)
+        End If
         Invalidate()
     End Sub
 

@@ -133,7 +133,7 @@ Public Class i68BevelOptionButton
         End Set
     End Property
 
-    <DefaultValue(GetType(Color), "WindowFrame")> _
+    <DefaultValue(GetType(Color), "SkyBlue")> _
     <Description("The color used when mouse is over the control.")> _
     <Category("Appearance")> _
     Property HoverColor() As Color
@@ -257,9 +257,13 @@ Public Class i68BevelOptionButton
         ' The handler runs synchronously inside this call, so the click returns only after the
         ' pressed flash has ended.
         RaiseEvent RaisedTimerEnabled()
-        ' The IsSelected setter above replaced the hover colour. It is put back while the pointer
-        ' stays over the control.
-        If IsMouseActive = True And IsMouseOn = True Then BackColor = HoverColor
+        ' The IsSelected setter above replaced the hover colour. It is put back, with its bevel
+        ' colours as on mouse enter, while the pointer stays over the control.
+        If IsMouseActive = True And IsMouseOn = True Then
+            BackColor = HoverColor
+            LightColor = ControlPaint.Light(HoverColor, 0.42)
+            DarkColor = ControlPaint.Dark(HoverColor, 0.62)
+        End If
         Invalidate()
     End Sub
 
@@ -332,6 +336,7 @@ Public Class i68BevelOptionButton
 
         'Setting default properties
         BackColor = SystemColors.Control
+        UnselectedBackColor = BackColor
         BorderColor = BackColor
         HoverColor = Color.SkyBlue
         StoredBackcolor = BackColor

@@ -455,8 +455,8 @@ Public Class i68DBCommander
         ' Report of the sure pairs. Each member is logged as "lastname firstname, id" followed by
         ' all the team ids it is linked to.
         For n = 0 To sureList_Birth.Count - 1
-            Bar.StepMinimum = 50 + (r / sureList_Birth.Count * 20)
-            Bar.StepMaximum = 51 + (r / sureList_Birth.Count * 20)
+            Bar.StepMinimum = 50 + (n / sureList_Birth.Count * 20)
+            Bar.StepMaximum = 51 + (n / sureList_Birth.Count * 20)
             index = -1
             ' The ids came from the Players table itself, so Find locates them as long as the rows
             ' have not been removed since.
@@ -503,8 +503,8 @@ Public Class i68DBCommander
         stringa = ""
         Dim c As Boolean = False
         For n = 0 To sureList_First_Last_JerseyNames.Count - 1
-            Bar.StepMinimum = 70 + (r / sureList_First_Last_JerseyNames.Count * 95)
-            Bar.StepMaximum = 71 + (r / sureList_First_Last_JerseyNames.Count * 95)
+            Bar.StepMinimum = 70 + (n / sureList_First_Last_JerseyNames.Count * 95)
+            Bar.StepMaximum = 71 + (n / sureList_First_Last_JerseyNames.Count * 95)
 
             ' A presumed pair is skipped when its checked player already heads a sure pair. Only
             ' the checked id is compared, not the match.
@@ -984,12 +984,12 @@ jump:
                 Loop
                 ' Overwrites the id in the service row before importing, so ServiceDatabase gets
                 ' the new id too.
-                myKitRow.Item("ID") = newkitID
+                myKitRow.Item("teamkitid") = newkitID
                 MainDatabase.Tables("teamkits").ImportRow(myKitRow.Row)
                 WriteLogLine(addstring & " " & newkitID & ", " & readKit.TeamID & " , " & readKit.TypeID & ".")
             Else
-                Dim current_index As Integer = myActionTable(0).Item("ID")
-                myKitRow.Item("ID") = current_index
+                Dim current_index As Integer = myActionTable(0).Item("teamkitid")
+                myKitRow.Item("teamkitid") = current_index
                 ' The existing row is deleted before the replacement is imported, so only one
                 ' current row holds that id.
                 myActionTable(0).Delete()
@@ -1399,10 +1399,10 @@ jump:
                         counter += 1
                         n = myMainSuccessivePlayerNamesTable.Find(counter)
                     Loop
-                    ' When the first free id is above 28999, Debugger.Break is called. The name is
+                    ' When the first free id is above 28999, an attached debugger breaks. The name is
                     ' still added with that id.
                     If counter > 28999 Then
-                        System.Diagnostics.Debugger.Break()
+                        If Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
                     End If
                     Dim newnameRow As DataRowView
                     newnameRow = myMainPlayerNamesTable.AddNew
@@ -1427,7 +1427,7 @@ jump:
                         n = myMainSuccessivePlayerNamesTable.Find(counter)
                     Loop
                     If counter > 28999 Then
-                        System.Diagnostics.Debugger.Break()
+                        If Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
                     End If
                     Dim newnameRow As DataRowView
                     newnameRow = myMainPlayerNamesTable.AddNew
@@ -1453,7 +1453,7 @@ jump:
                             n = myMainSuccessivePlayerNamesTable.Find(counter)
                         Loop
                         If counter > 28999 Then
-                            System.Diagnostics.Debugger.Break()
+                            If Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
                         End If
                         Dim newnameRow As DataRowView
                         newnameRow = myMainPlayerNamesTable.AddNew
@@ -1479,7 +1479,7 @@ jump:
                         n = myMainSuccessivePlayerNamesTable.Find(counter)
                     Loop
                     If counter > 28999 Then
-                        System.Diagnostics.Debugger.Break()
+                        If Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
                     End If
                     Dim newnameRow As DataRowView
                     newnameRow = myMainPlayerNamesTable.AddNew

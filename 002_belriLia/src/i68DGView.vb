@@ -275,6 +275,9 @@ Public Class i68DGView
                                 cDataIsDate = True
                                 Exit For
 
+                            ElseIf IsDBNull(Me.Item(cDC.Ordinal, cLoopCounter - 1).Value) Then
+                                ' An empty database value tells nothing of the type.
+
                             ElseIf Me.Item(cDC.Ordinal, cLoopCounter - 1).Value = ("False") Or Me.Item(cDC.Ordinal, cLoopCounter - 1).Value = ("True") Then
                                 cDataIsBooleanCalc = True
                                 Exit For
@@ -310,6 +313,9 @@ Public Class i68DGView
                                 cDataIsDate = True
                                 Exit For
 
+                            ElseIf IsDBNull(Me.Item(cDC.Ordinal, cLoopCounter - 1).Value) Then
+                                ' An empty database value tells nothing of the type.
+
                             ElseIf Me.Item(cDC.Ordinal, cLoopCounter - 1).Value = ("False") Or Me.Item(cDC.Ordinal, cLoopCounter - 1).Value = ("True") Then
                                 cDataIsBooleanCalc = True
                                 Exit For
@@ -342,7 +348,7 @@ Public Class i68DGView
                             _ColumnsDataDescription(cDC.Ordinal) = "Int32"
 
                         Else
-                            Stop
+                            If Debugger.IsAttached Then Stop
                             _ColumnsDataDescription(cDC.Ordinal) = "String"
                         End If
 
@@ -387,7 +393,7 @@ Public Class i68DGView
                     _ColumnsDataDescription(cDC.Ordinal) = "Date"
 
                 Case Else
-                    Stop
+                    If Debugger.IsAttached Then Stop
                     MsgBox(cDataColName.ToString)
 
             End Select
@@ -458,7 +464,7 @@ Public Class i68DGView
 
     End Sub
 
-    Public Sub ReplaceDataSource(ByVal datasource As String)
+    Public Sub ReplaceDataSource(ByVal datasource As Object)
 
         Me.DataSource = datasource
 
@@ -586,8 +592,9 @@ Public Class i68DGView
 
     Private Sub i68DGView_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles Me.CellValueChanged
 
-        ' Flags are indexed [column, row] and are allocated only when the data source or data
-        ' member changes.
+        ' Flags are indexed [column, row] and are allocated when the data source or data member
+        ' changes; a row added past them, or a grid with no data source, gets room here.
+        If _CellHasChanges Is Nothing OrElse e.RowIndex > _CellHasChanges.GetUpperBound(1) Then ReDim Preserve _CellHasChanges(maxColumns, e.RowIndex)
         _CellHasChanges(e.ColumnIndex, e.RowIndex) = True
 
     End Sub
@@ -600,7 +607,7 @@ Public Class i68DGView
 
         Select Case _ColumnsDataDescription(sender.currentcelladdress.x)
             Case "Byte", "Int16", "Int32", "Double", "Float"
-                Stop
+                If Debugger.IsAttached Then Stop
             Case Else
 
         End Select
@@ -674,7 +681,7 @@ ErrorHandler:
         If IsNumeric(Item(Column, Row).Value) Then
             ' FloatTest
             If Item(Column, Row).Value <> Int(Item(Column, Row).Value) Then
-                If _ColumnsDataDescription(Column) <> "Float" Then
+                If _ColumnsDataDescription(Column) <> "Double" Then
                     ActiveCellHasError = True
 
                 Else
@@ -723,8 +730,8 @@ ErrorHandler:
 
         Else
             If IsDate(Item(Column, Row).Value) Then
-                ' A value that parses as a date passes only when the description is "Time".
-                If _ColumnsDataDescription(Column) <> "Time" Then
+                ' A value that parses as a date passes only when the description is "Date".
+                If _ColumnsDataDescription(Column) <> "Date" Then
                     ActiveCellHasError = True
 
                 Else

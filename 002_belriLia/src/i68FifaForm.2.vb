@@ -87,7 +87,7 @@ Partial Public Class i68FifaForm
             If _IsMultiThreadingEnabled <> value Then
                 _IsMultiThreadingEnabled = value
                 If _IsMultiThreadingEnabled Then
-                    bbBar.EnableAutoIncrement()
+                    If HasBarBox Then bbBar.EnableAutoIncrement()
                     isBarThreadActive = True
                     If HasStatusLabel Then lblStatus.EnableFlashing()
                     isFlashThreadActive = True
@@ -236,8 +236,7 @@ Partial Public Class i68FifaForm
 
     Private Sub i68FifaForm_ApplicationLanguageChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ApplicationLanguageChanged
         Dim ProgramName As String = Application.ProductName
-        ' This is a relative path, so it resolves against the current working directory. The
-        ' flag image below is anchored to StartupPath.
+        ' A relative path: the reader puts it under StartupPath, as the flag image below.
         LanguageReader.FileName = "PrgData\" & ProgramName & CurrentLanguage & ".lng"
         If HasFlagButton Then
             Dim tmpName As String = Application.StartupPath & "\PrgData\i68Flag" & CurrentLanguage & ".jpg"

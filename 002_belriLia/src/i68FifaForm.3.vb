@@ -171,7 +171,7 @@ Partial Public Class i68FifaForm
                         GoTo ContinueExecution
                     Case Is = 2
                         ' Found two: exclude the BH-patch files
-                        Dim tmpExclude As Integer
+                        Dim tmpExclude As Integer = 0
                         ' tmpExclude is the index of the entry to keep. It is 1 when only the
                         ' first entry comes from patch.big or cards_patch.big, otherwise 0. The
                         ' second test runs last, so when both entries or neither come from those
@@ -661,10 +661,10 @@ Partial Public Class i68FifaForm
                             Dim tmpFileName As String
                             tmpFileName = IO.Path.GetFileNameWithoutExtension(tmpPatchFile.FileName)
                             If Strings.Left(tmpFileName, 4).ToLower = "font" Then
-                                ' Length minus 5 drops the font prefix plus one more character. So
-                                ' font_12 passes 12 to the numeric test, while font12 passes only
-                                ' 2.
-                                If IsNumeric(Strings.Right(tmpFileName, Len(tmpFileName) - 5)) = True Then
+                                ' From the sixth character on: the font prefix plus one more character
+                                ' are dropped. So font_12 passes 12 to the numeric test, font12 passes
+                                ' only 2, and a bare font passes nothing.
+                                If IsNumeric(Mid(tmpFileName, 6)) = True Then
                                     tmpPatchFile.FifaName = i68GameManager.GamePath & "\Game\data\sceneassets\jerseyfonts\" & IO.Path.GetFileName(tmpPatchFile.FileName)
                                     tmpPatchFile.IsUnknownFile = False
                                     tmpPatchFile.IsBHExtraFile = True

@@ -143,12 +143,12 @@ Partial Public Class i68FifaForm
                             End Try
                         End If
                     End If
-                ' A .rmc script edits the .lua of the same base name, so that .lua is the file
-                ' backed up.
-                Case ".rmc"
+                ' A .rmc or .rmcom script edits the .lua of the same base name, so that .lua is the
+                ' file backed up.
+                Case ".rmc", ".rmcom"
                     If canModifyLUA = True Then
                         If Manager.CopyREVMODFiles = False Then
-                            Debugger.Break()
+                            If Debugger.IsAttached Then Debugger.Break()
                         End If
                         Dim ResourceLuaFile As String = i68GameManager.GamePath & "\Game\data\fifarna\lua\assets\" & Path.GetFileNameWithoutExtension(PF.FileName) & ".lua"
                         Dim BackupLuaFile As String = Manager.BackupPath & "\" & Path.GetFileNameWithoutExtension(PF.FileName) & ".lua"
@@ -275,7 +275,15 @@ Partial Public Class i68FifaForm
                 If Not File.Exists(PF.FifaName) Or (File.Exists(PF.FifaName) And canOverwriteFiles = True) Then
                     ' Skips a missing source and avoids copying a file onto itself.
                     If File.Exists(PF.SourceName) And Not PF.SourceName = PF.FifaName Then
-                        File.Copy(PF.SourceName, PF.FifaName, True)
+                        ' A target in use or read-only stops the install as a busy index does.
+                        Try
+                            File.Copy(PF.SourceName, PF.FifaName, True)
+                        Catch ex As Exception
+                            Sentinel.ShowMessage(201, PF.FifaName)
+                            WriteLogLine(KO)
+                            isWorkInterrupted = True
+                            Continue For
+                        End Try
 
                         If needExitCleaning = True Then
 
@@ -457,7 +465,7 @@ Partial Public Class i68FifaForm
         If isWorkInterrupted = False Then
             CurrentStatus = FormStatusModes.Waiting
         Else
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
             ExitApplication()
         End If
 

@@ -206,7 +206,7 @@ Partial Public Class i68FifaForm
                 Continue For
             End If
 
-            If InStr(Path.GetDirectoryName(FileName), "data\sceneassets\") <> 0 Then
+            If InStr(unifiedPath, "data\sceneassets\") <> 0 Then
                 cYear += 1
                 Continue For
             End If

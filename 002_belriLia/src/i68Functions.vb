@@ -211,8 +211,8 @@ Public Module i68Functions
         Return myPid
     End Function
     ''' <summary>
-    ''' Returns only after the shell process has exited. Because of /k, that happens only when the
-    ''' shell itself is closed, not when ProgramName ends.
+    ''' Returns only after the shell process has exited. A hidden shell runs ProgramName with /c and
+    ''' ends with it; a shown one keeps /k, so that happens only when the shell itself is closed.
     ''' </summary>
     Public Function StartDosProcess(ByVal ProgramName As String, ByVal WorkingPath As String, ByVal IsHidden As Boolean) As Boolean
         Dim myPid As New Process
@@ -224,7 +224,7 @@ Public Module i68Functions
             myPid.StartInfo.WindowStyle = ProcessWindowStyle.Normal
         End If
         myPid.StartInfo.WorkingDirectory = WorkingPath
-        myPid.StartInfo.Arguments = "/k " + ProgramName
+        myPid.StartInfo.Arguments = If(IsHidden, "/c ", "/k ") + ProgramName
         myPid.Start()
         'Wait until the process has exited
         While myPid.HasExited = False
@@ -1026,7 +1026,7 @@ Public Module i68Functions
             If Not oRegKey Is Nothing Then
                 regValue = oRegKey.GetValue(KeyName)
                 ' Drops one trailing backslash, so a stored "C:\Game\" comes back as "C:\Game".
-                If regValue.EndsWith("\") Then regValue = regValue.Substring(0, regValue.Length - 1)
+                If regValue IsNot Nothing AndAlso regValue.EndsWith("\") Then regValue = regValue.Substring(0, regValue.Length - 1)
                 oRegKey.Close()
             End If
 
@@ -1044,7 +1044,7 @@ Public Module i68Functions
             IO.File.SetAttributes(FileName, IO.FileAttributes.Normal)
 
         Catch Wha As Exception
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
             Return False
         End Try
         Return True

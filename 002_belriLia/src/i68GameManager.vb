@@ -96,7 +96,7 @@ Public Class i68GameManager
                     DeleteFileReference(0, relativeName)
 
                 Case Else
-                    Debugger.Break()
+                    If Debugger.IsAttached Then Debugger.Break()
             End Select
 
         Catch
@@ -141,7 +141,7 @@ Public Class i68GameManager
                     Next
 
                 Case Else
-                    Debugger.Break()
+                    If Debugger.IsAttached Then Debugger.Break()
             End Select
         Catch
             Return False
@@ -239,7 +239,7 @@ Public Class i68GameManager
                                 .CurrentArchive &= ".big"
                                 .RemoveBHReference()
                             Case Else
-                                Debugger.Break()
+                                If Debugger.IsAttached Then Debugger.Break()
                         End Select
                     Else
                         Return False
@@ -1091,8 +1091,8 @@ Public Class i68GameManager
                         Else
                             ' A row without fifaid matches by name instead: its shortname must
                             ' occur in MainName and its nationid must equal CountryID.
-                            If InStr(t.MainName, KeyRow("shortname")) <> 0 Then
-                                If Not IsDBNull(KeyRow("nationid")) And KeyRow("nationid") = t.CountryID Then
+                            If Not IsDBNull(KeyRow("shortname")) AndAlso InStr(t.MainName, KeyRow("shortname")) <> 0 Then
+                                If Not IsDBNull(KeyRow("nationid")) AndAlso KeyRow("nationid") = t.CountryID Then
                                     If Not IsDBNull(KeyRow("i68name")) Then t.MainName = CStr(KeyRow("i68name"))
                                     If Not IsDBNull(KeyRow("fullname")) Then t.LongName = CStr(KeyRow("fullname"))
                                     If Not IsDBNull(KeyRow("shortname")) Then t.ShortName = CStr(KeyRow("shortname"))

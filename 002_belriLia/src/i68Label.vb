@@ -142,8 +142,9 @@ Public Class i68Label
     Protected Overrides Sub OnMouseHover(e As EventArgs)
         MyBase.OnMouseHover(e)
         If _IsMouseActive Then
-            ' Only the text colour changes; the background stays as set.
-            _DrawingColor = _HoverColor
+            ' Only the text colour changes; the background stays as set. With no hover colour set
+            ' the text keeps its colour.
+            _DrawingColor = If(_HoverColor.IsEmpty, Me.ForeColor, _HoverColor)
             Me.Invalidate()
         End If
     End Sub
@@ -178,7 +179,7 @@ Public Class i68Label
         ' then 0. Alpha stays at or below 100 of 255, so the shadow is never fully opaque.
         For i As Integer = 1 To maxAxis
 
-            rc.Offset(maxAxis / _ShadowOffsetsXY.X, maxAxis / _ShadowOffsetsXY.Y)
+            rc.Offset(_ShadowOffsetsXY.X / maxAxis, _ShadowOffsetsXY.Y / maxAxis)
             pe.Graphics.DrawString(Me.Text, Me.Font, New SolidBrush(Color.FromArgb((100 - ((100 * i) / maxAxis)), ShadowColor)), rc, _TextAlignFormat)
 
         Next

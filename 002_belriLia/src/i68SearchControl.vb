@@ -107,10 +107,12 @@ Public Class i68SearchControl
         Dim issomethingfound As Boolean = False
         Dim stringtocheck As String
 
-        If stringcomp = "" Then Return False
-        ' Returns without touching ItemFoundIndex or OtherItemFound, so the caller acts on their
-        ' previous values.
-        If Me.SearchingList.Items.Count - Me.ItemFoundIndex = 0 Then Return False
+        ' With no text, or nothing left to search, nothing is found.
+        If stringcomp = "" Or Me.SearchingList.Items.Count - Me.ItemFoundIndex = 0 Then
+            Me.ItemFoundIndex = -1
+            Me.OtherItemFound = False
+            Return False
+        End If
 
         Dim i As Integer = Me.ItemFoundIndex
         ' If nothing matches from the start index, -1 is left here and the selection stays as it

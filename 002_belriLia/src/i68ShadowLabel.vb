@@ -91,7 +91,7 @@ Public Class i68ShadowLabel
         ' then 0, so the farthest copy is invisible.
         For i As Integer = 1 To maxAxis
 
-            rc.Offset(maxAxis / ShadowOffsets.X, maxAxis / ShadowOffsets.Y)
+            rc.Offset(ShadowOffsets.X / maxAxis, ShadowOffsets.Y / maxAxis)
             pe.Graphics.DrawString(Me.Text, Font, New SolidBrush(Color.FromArgb((100 - ((100 * i) / maxAxis)), ShadowColor)), rc, TextAlignFormat)
 
         Next

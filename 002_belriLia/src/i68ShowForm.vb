@@ -171,6 +171,8 @@ Public Class i68ShowForm
         Dim ext As String, ddsf As DdsFile, rx3f As RX3File, bif As BIGFile
 
         ext = System.IO.Path.GetExtension(Me.CurrentFileName)
+        ' One texture unless the file holds more, so a file after an .rx3 does not keep its count.
+        Me.CurrentFileTexturesCount = 1
         Select Case ext
             Case ".lua", ".ini", ".txt", ".nfo", ".dat", ".dbt", ".dbc", ".dbtab", ".dbcom"
                 Me.CurrentMode = InfoModes.Text
@@ -340,7 +342,7 @@ Public Class i68ShowForm
                 End If
                 Me.picbox.Visible = True
             Case Else
-                Debugger.Break()
+                If Debugger.IsAttached Then Debugger.Break()
         End Select
     End Sub
 

@@ -347,7 +347,7 @@ Public Class i68SpotForm
             ' when a child control has focus.
             Select Case CurrentStatus
                 Case Is = FormStatusModes.Working
-                    i68FifaForm.isWorkInterrupted = False
+                    i68FifaForm.isWorkInterrupted = True
                 Case Else
                     i68FifaForm.isWorkInterrupted = False
                     Return

@@ -26,10 +26,10 @@ Public Class CommanderTests
         sk.Rows.Add(sk.Rows(0).ItemArray)
         sk.Rows(1).ItemArray = {700, 1, 700, 1, 7, 4}
         sk.Rows(1)("teamtechid") = 7
+        sk.Rows(0)("teamkitid") = 650 ' the matched kit keeps the main id 633, the new one takes the first free id
         Dim c = Commander(service)
         c.MergeKitsTable()
-        Assert.Equal({"633:5:0:9", "700:7:1:4"}, Values("teamkits", "CollarType > 1", "teamkitid", "teamkitid", "teamtechid", "teamkittypetechid", "CollarType"))
-        Assert.Equal({"1"}, Values("teamkits", "teamkitid = 700", "", "ID"))
+        Assert.Equal({"1:7:1:4", "633:5:0:9"}, Values("teamkits", "CollarType > 1", "teamkitid", "teamkitid", "teamtechid", "teamkittypetechid", "CollarType"))
 
         Dim dbt As New DataSet
         AddTable(dbt, "teamkits", "teamkitid,teamtechid,teamkittypetechid,CollarType", {1, 7, 3, 2}, {2, 5, 2, 8})

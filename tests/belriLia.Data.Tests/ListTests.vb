@@ -58,12 +58,14 @@ Public Class ListTests
         Assert.Equal(2.0, m.Teams(0).i68ID)
     End Sub
 
-    ' A row without fifaid whose short name is not part of any team name changes nothing.
+    ' A row without fifaid whose short name is not part of any team name, or that has no short name or no nation,
+    ' changes nothing.
     <Fact>
     Sub ExtraDataByNameNeedsTheShortNameInsideTheTeamName()
         Dim m = OpenManager()
         Dim d = TempFolder()
-        WriteXlsx(Path.Combine(d, "x.xlsx"), i68Columns.Split(","c), {9.0, "Juve", Nothing, "Juv", Nothing, Nothing, 0.0, 1.0})
+        WriteXlsx(Path.Combine(d, "x.xlsx"), i68Columns.Split(","c), {9.0, "Juve", Nothing, "Juv", Nothing, Nothing, 0.0, 1.0},
+                  {10.0, "Toro", Nothing, "Tor", Nothing, Nothing, Nothing, 0.0}, {11.0, "None", Nothing, Nothing, Nothing, Nothing, Nothing, 0.0})
         m.Teams.Add(New FifaTeam With {.ID = 9, .MainName = "Juventus"})
         m.Teams.Add(New FifaTeam With {.ID = 8, .MainName = "Torino"})
         Assert.True(m.LoadTeamsExtraDatafromi68ExcelFile(d, "x.xlsx"))

@@ -12,6 +12,9 @@ Public Class RecordTests
         Assert.Equal("3 4-4-2 25", t.Formation.FormationID & " " & t.Formation.Name & " " & t.Formation.Positions(10))
         Assert.True(t.GetPlayersList())
         Assert.Equal("2 1 Bianchi Luca 25", t.PlayersCount & " " & t.GoaliesCount & " " & t.Players(9).FullName & " " & t.Players(9).CurrentPosition)
+        Row("teamplayerlinks", "artificialkey=1")("jerseynumber") = 10 ' shirt 9 changes to 10: loaded again, 9 is empty
+        Assert.True(t.GetPlayersList())
+        Assert.True(t.Players(9) Is Nothing And t.Players(10).ID = 2)
         t.CreateNewKit(3)
         Assert.Equal(13, t.KitsCollection)
         Assert.False(t.CheckIsSpecial())
@@ -47,6 +50,7 @@ Public Class RecordTests
         Dim t As New FifaTeam With {.ID = 5}
         Dim missing = Path.Combine(game, "none")
         Assert.Equal(New Size(4, 2), t.GetCrest("data/crest/l5.dds", missing).Size)
+        Assert.Null(t.GetCrest("data/crest/l6.dds", missing))
         Assert.Equal(New Size(8, 4), t.GetMainLogo("data/logos/5.big", missing).Size)
         Assert.Null(t.GetMainLogo("data/logos/6.big", missing))
         Dim standard = Path.Combine(game, "6.big")
@@ -70,6 +74,9 @@ Public Class RecordTests
         Assert.True(p.GetTeamLinks())
         Assert.True(p.IsInNationalTeam And Not p.IsFreeAgent)
         Assert.Equal({5}, p.TeamLinks.Select(Function(l) l.TeamID))
+        p.TeamLinks(0).PlayerJerseyNumber = 7
+        Assert.True(p.UpdateJerseyNumber()) ' the national team link is left as it is
+        Assert.Equal({7, 9}, {1, 2}.Select(Function(k) CInt(Row("teamplayerlinks", "artificialkey=" & k)("jerseynumber"))))
 
         p.LastNameID = 15
         p.JerseyNameID = 15

@@ -6,6 +6,9 @@ Public Class ModFileTests
         NewGame(i68GameManager.GameVersions.Fifa13)
         Dim form As belriLiaExample.ExampleForm = NewForm()
         Dim list As List(Of i68FifaForm.PatchFile) = NewMod(form)
+        Dim font As String = form.ModsPath & "/font.ttf" ' the bare font prefix: no number follows it
+        File.WriteAllText(font, "")
+        list.Add(New i68FifaForm.PatchFile With {.SourceName = font, .FileInfo = New FileInfo(font)})
         RunJob(Sub() form.CheckFiles(list, form.ModsPath))
 
         Dim kit As i68FifaForm.PatchFile = Find(list, "kit_1_0_0.rx3")
@@ -15,12 +18,14 @@ Public Class ModFileTests
         Assert.True(Find(list, "boots.dbc").IsDBCommandFile)
         Assert.True(Find(list, "x.rmc").IsRMODCommandFile)
         Assert.True(Find(list, "readme.txt").IsUnknownFile)
+        Assert.True(Find(list, "font.ttf").IsUnknownFile)
         Dim log As String = LogText()
         Assert.Contains("File found in the .big archives: kit_1_0_0.rx3", log)
         Assert.Contains("Identified database table", log)
         Assert.Contains("Identified db commands file", log)
         Assert.Contains("Identified rev.mod commands file", log)
         Assert.Contains("Unknown file found: readme.txt", log)
+        Assert.Contains("Unknown file found: font.ttf", log)
     End Sub
 
     <Fact>

@@ -77,6 +77,12 @@ Public Class ControlTests
                    button.Enable()
                    Assert.Equal(Color.RoyalBlue, button.BackColor)
                    Assert.Equal(Color.White, button.ForeColor)
+                   button.IsMouseActive = True
+                   Raise(button, "OnMouseEnter", EventArgs.Empty)
+                   AddHandler button.Click, Sub() button.Disable()
+                   Click(button) ' its click handler disables the hovered button
+                   Assert.Equal(Color.Gray, button.BackColor)
+                   Assert.Equal(SystemColors.Control, New i68BevelOptionButton().BorderColor)
 
                    Dim selectedInClick As Boolean = False
                    AddHandler toggle.Click, Sub() selectedInClick = toggle.IsSelected
@@ -99,6 +105,7 @@ Public Class ControlTests
     <Fact>
     Public Sub LabelsDrawTheirTextAndActiveLabelHoversAndFlashes()
         Dim label As New i68Label With {.Text = "Name", .Width = 120, .ForeColor = Color.White, .HoverColor = Color.Red}
+        Dim plain As New i68Label With {.Text = "Plain", .Top = 160, .Width = 120, .ForeColor = Color.White, .ShadowOffsets = New Point(4, 0)}
         Dim shadow As New i68ShadowLabel With {.Top = 40, .ForeColor = Color.White}
         Dim active As New i68ActiveLabel With {.Text = "Live", .Top = 80, .FlashingInterval = 20}
         Dim box As New i68BevelBox With {.Top = 120}
@@ -106,6 +113,9 @@ Public Class ControlTests
                    Assert.DoesNotContain(Color.Red.ToArgb(), Drawn(label).Select(Function(c) c.ToArgb()))
                    Raise(label, "OnMouseHover", EventArgs.Empty)
                    Assert.Contains(Color.Red.ToArgb(), Drawn(label).Select(Function(c) c.ToArgb()))
+                   Raise(plain, "OnMouseHover", EventArgs.Empty) ' no hover colour: the text keeps its own
+                   Assert.Contains(Color.White.ToArgb(), Drawn(plain).Select(Function(c) c.ToArgb()))
+                   shadow.ShadowOffsets = New Point(0, 3)
 
                    Dim width As Integer = shadow.Width
                    shadow.Text = "A much longer shadow text"
@@ -133,7 +143,7 @@ Public Class ControlTests
                    Assert.Equal(Color.Navy, box.BorderColor)
                    Assert.Equal(2.0F, box.BorderSize)
                    Assert.True(OnScreen(box).Distinct().Count() > 1)
-               End Sub, label, shadow, active, box)
+               End Sub, label, shadow, active, box, plain)
     End Sub
 
     <Fact>

@@ -42,7 +42,7 @@ Public Class WorkerTests
     <Fact>
     Public Sub RARWorkerExtractsOneExtractsAllAndLists()
         Dim folder As String = TempFolder()
-        Dim archive As String = Path.Combine(TempFolder(), "kits.zip")
+        Dim archive As String = Path.Combine(TempFolder(), "kits mod.zip")
         Using zip As ZipArchive = ZipFile.Open(archive, ZipArchiveMode.Create)
             For Each name As String In {"data/one.txt", "data/sub/two.txt"}
                 Using w As New StreamWriter(zip.CreateEntry(name).Open())

@@ -55,6 +55,18 @@ Public Class ControlTests
                 Assert.Equal("CLOSE", searcher.searchbutton.Text)
                 Raise(searcher.searchbutton, "OnClick", EventArgs.Empty)
                 Assert.False(searcher.Visible)
+                searcher.Visible = True
+                Part(Of TextBox)(searcher, "textbox").Text = "ROSS"
+                Raise(searcher.searchbutton, "OnClick", EventArgs.Empty)
+                Part(Of TextBox)(searcher, "textbox").Text = "" ' cleared after a match: the next click finds nothing
+                Raise(searcher.searchbutton, "OnClick", EventArgs.Empty)
+                Assert.Equal(0, list.SelectedIndex)
+                Assert.Equal("CLOSE", searcher.searchbutton.Text)
+                Dim empty As New i68SearchControl With {.SearchingList = New ListBox}
+                form.Controls.Add(empty)
+                Part(Of TextBox)(empty, "textbox").Text = "ROSS"
+                Raise(empty.searchbutton, "OnClick", EventArgs.Empty)
+                Assert.Equal("CLOSE", empty.searchbutton.Text)
                 form.Close()
             End Sub)
     End Sub

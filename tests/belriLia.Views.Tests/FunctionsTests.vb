@@ -81,6 +81,7 @@ Public Class FunctionsTests
         End Using
         Try
             Assert.Equal("C:\Games\FIFA 13", i68Functions.ReadRegKey(tree, "Install Dir"))
+            Assert.Null(i68Functions.ReadRegKey(tree, "Version"))
             Assert.Equal("FIFA 13", i68Functions.ReadDefaultKeyValue(tree))
             Assert.Equal("", i68Functions.ReadDefaultKeyValue(tree & "\missing"))
         Finally

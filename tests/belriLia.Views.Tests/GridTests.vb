@@ -49,6 +49,33 @@ Public Class GridTests
                 grid.EditingControl.Text = "abc"
                 grid.EndEdit()
                 Assert.Equal(9, ds.Tables(0).Rows(8)("teamid"))
+
+                ' values checked by the detected rules, a row past the first 201 edited, a data source with an empty
+                ' name and a date column
+                Dim hasError = Function(column As Integer, row As Integer) As Boolean
+                                   grid.CellValueTest(column, row, True)
+                                   Return CBool(GetType(i68DGView).GetField("ActiveCellHasError", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(grid))
+                               End Function
+                Assert.False(hasError(3, 0))
+                For i As Integer = 11 To 205
+                    ds.Tables(0).Rows.Add(i, "60", "Team" & i, "5", "1")
+                Next
+                Application.DoEvents()
+                grid.Rows(204).Cells(2).Value = "Last"
+                Assert.Equal("Last", ds.Tables(0).Rows(204)("name"))
+                Dim other As New DataSet
+                Dim since As DataTable = Table("teams")
+                other.Tables.Add(since)
+                since.Columns.Add("since", GetType(String))
+                For Each r As DataRow In since.Rows
+                    r("since") = "2013-01-01"
+                Next
+                since.Rows(0)("name") = DBNull.Value
+                grid.ReplaceDataSource(other)
+                grid.DataMember = "teams"
+                grid.DetectDataRules()
+                Assert.Equal({"String", "Double", "Boolean", "Date"}, grid.ColumnsDataDescription.Skip(2).Take(4))
+                Assert.False(hasError(5, 0))
                 form.Close()
             End Sub)
     End Sub

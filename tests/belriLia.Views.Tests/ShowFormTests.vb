@@ -52,15 +52,19 @@ Public Class ShowFormTests
         OnUi(
             Sub()
                 Dim owner As Form = Host(New Label)
-                Dim viewer As New i68ShowForm With {.FileList = {dds, rx3, big, text}.Select(AddressOf Patch).ToList()}
+                Dim viewer As New i68ShowForm With {.FileList = {dds, big, rx3, text}.Select(AddressOf Patch).ToList()}
                 Dim pic As PictureBox = Part(Of PictureBox)(viewer, "picbox")
                 Dim widths As New List(Of Integer)
                 AddHandler pic.BackgroundImageChanged, Sub() widths.Add(pic.BackgroundImage.Width)
-                CType(GetType(i68ShowForm).GetProperty("tmrDelay", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(viewer), Timer).Interval = 50
+                Dim timer As Timer = CType(GetType(i68ShowForm).GetProperty("tmrDelay", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(viewer), Timer)
+                timer.Interval = 50
+                Dim shown As New List(Of Integer) ' the file shown after each tick: the text after the .rx3 once
+                AddHandler timer.Tick, Sub() shown.Add(viewer.CurrentFileIndex)
                 viewer.Show(owner)
                 Assert.True(viewer.AutoShowEnabled)
                 Assert.True(WaitFor(Function() widths.Count >= 5))
-                Assert.Equal({4, 8, 6, 2, 4}, widths.Take(5))
+                Assert.Equal({4, 2, 8, 6, 4}, widths.Take(5))
+                Assert.Equal({1, 2, 2, 3, 0}, shown.Take(5))
                 Assert.True(WaitFor(Function() viewer.CurrentFileIndex = 3))
                 Assert.False(pic.Visible)
                 Assert.True(Part(Of RichTextBox)(viewer, "textbox").Visible)
