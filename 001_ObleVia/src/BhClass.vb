@@ -149,7 +149,7 @@ Public Class BhClass
             binaryReader.BaseStream.Position = bigfilesettings.offset(i)
             Dim ReadByteArray As Byte() = binaryReader.ReadBytes(5)
             If ReadByteArray(0) = 16 And ReadByteArray(1) = 251 Then
-                bigfilesettings.uncsize(i) = CLng(ReadByteArray(2) * 65536) + CLng(ReadByteArray(3) * 256) + ReadByteArray(4)
+                bigfilesettings.uncsize(i) = ReadByteArray(2) * 65536 + ReadByteArray(3) * 256 + ReadByteArray(4)
             Else
                 bigfilesettings.uncsize(i) = 0
             End If
@@ -254,7 +254,7 @@ Public Class BhClass
             Dim str() As Byte = {99, 104, 117, 110, 107, 122, 105, 112}
             fs.Read(buffer, 0, 8)
             Dim i As Byte = 0
-            While 1 <> 0
+            While True
                 If buffer(i) <> str(i) Then
                     Console.WriteLine("Fehler beim decomprimieren der Datei")
                     Exit Function
@@ -378,18 +378,18 @@ Public Class BhClass
                         Console.WriteLine("File {0} compressed from {1} to {2} bytes.", inputinfo.Name, inputinfo.Length.ToString, outfs.Length.ToString)
                     Finally
                         If Not comps Is Nothing Then
-                            CType(comps, IDisposable).Dispose()
+                            comps.Dispose()
                         End If
                     End Try
                 Finally
                     If Not outfs Is Nothing Then
-                        CType(outfs, IDisposable).Dispose()
+                        outfs.Dispose()
                     End If
                 End Try
             End If
         Finally
             If Not inputStream Is Nothing Then
-                CType(inputStream, IDisposable).Dispose()
+                inputStream.Dispose()
             End If
         End Try
     End Sub
@@ -407,7 +407,7 @@ Public Class BhClass
             CopyStreamContents(decomps, outfstrm)
         Finally
             If Not decomps Is Nothing Then
-                CType(decomps, IDisposable).Dispose()
+                decomps.Dispose()
             End If
         End Try
         outfstrm.Close()
@@ -467,18 +467,18 @@ Public Class BhClass
         Return ausgabe
     End Function
     'Funktion für endianverdrehung zur speicherung
-    Private Function bitEndianConversion(ByVal sofsf As Int32) As Int32
-        Dim flip As Int32 = sofsf And 255
-        For prom As Byte = 0 To 2
-            sofsf = sofsf >> 8
-            flip = (flip * 256) + (sofsf And 255)
+    Private Function bitEndianConversion(ByVal wert As Int32) As Int32
+        Dim flip As Int32 = wert And 255
+        For i As Byte = 0 To 2
+            wert = wert >> 8
+            flip = (flip * 256) + (wert And 255)
         Next
         Return flip
     End Function
     'Funktion für endianverdrehung hashwert uint zu uint
     Private Function hashBH(ByVal einzelner As ULong) As ULong
         Dim flip As ULong = einzelner And 255
-        For prom As Integer = 0 To 6
+        For i As Integer = 0 To 6
             einzelner = einzelner >> 8
             flip = (flip * 256) + (einzelner And 255)
         Next
@@ -486,7 +486,7 @@ Public Class BhClass
     End Function
     Private Function hexToDec(ByVal hex As String) As Integer
         Try
-            Return CInt(Int32.Parse(hex, System.Globalization.NumberStyles.HexNumber))
+            Return Int32.Parse(hex, System.Globalization.NumberStyles.HexNumber)
         Catch
             Return 0
         End Try
@@ -562,8 +562,8 @@ Public Class BhClass
             If Not File.Exists(sFile) Then
                 rc = False
             Else
-                Dim defi As New FileInfo(sFile)
-                With defi
+                Dim dateiinfo As New FileInfo(sFile)
+                With dateiinfo
                     Try
                         If CBool(.Attributes And FileAttributes.ReadOnly) Then
                             .Attributes = .Attributes Xor FileAttributes.ReadOnly

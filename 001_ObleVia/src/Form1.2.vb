@@ -275,17 +275,17 @@ Public Class Form1
         Catch
         End Try
     End Sub
-    Private Sub BhButtonStatus(ByVal disabled As Boolean)
-        BigListBox.Enabled = disabled
-        filelistbox.Enabled = disabled
-        regensingleexternbutton.Enabled = disabled
-        regensingleinternbutton.Enabled = disabled
-        regenexternbutton.Enabled = disabled
-        regeninternbutton.Enabled = disabled
-        helpbutton.Enabled = disabled
-        myfhleditingbutton.Enabled = disabled
-        orderbynamebutton.Enabled = disabled
-        orderbytickedbutton.Enabled = disabled
+    Private Sub BhButtonStatus(ByVal enabled As Boolean)
+        BigListBox.Enabled = enabled
+        filelistbox.Enabled = enabled
+        regensingleexternbutton.Enabled = enabled
+        regensingleinternbutton.Enabled = enabled
+        regenexternbutton.Enabled = enabled
+        regeninternbutton.Enabled = enabled
+        helpbutton.Enabled = enabled
+        myfhleditingbutton.Enabled = enabled
+        orderbynamebutton.Enabled = enabled
+        orderbytickedbutton.Enabled = enabled
     End Sub
     ' -------------------- Sotierung -------------------------
     Private Sub orderbynamebutton_Click(sender As Object, e As EventArgs) Handles orderbynamebutton.Click
@@ -297,10 +297,10 @@ Public Class Form1
     End Sub
     Sub Liste_Sortieren(ByVal Liste As CheckedListBox)
         Dim S As String = ""
-        Dim Variable_1 As Long
+        Dim i As Long
 
-        For Variable_1 = 0 To Liste.Items.Count - 1
-            S = S & Liste.Items(Variable_1) & "; " & Liste.GetItemCheckState(Variable_1).ToString & ", "
+        For i = 0 To Liste.Items.Count - 1
+            S = S & Liste.Items(i) & "; " & Liste.GetItemCheckState(i).ToString & ", "
         Next
 
         If Len(S) > 0 Then S = S.Substring(0, Len(S) - 2)
@@ -311,14 +311,13 @@ Public Class Form1
             .Items.Clear()
             .Visible = False
         End With
-        Dim obergrenze As Long = UBound(aufteilung)
         Dim status() As String
-        For Variable_1 = 0 To aufteilung.Length - 1
-            status = Split(aufteilung(Variable_1), "; ")
+        For i = 0 To aufteilung.Length - 1
+            status = Split(aufteilung(i), "; ")
             If status(1) = "Checked" Then Liste.Items.Add(status(0), True)
         Next
-        For Variable_1 = 0 To aufteilung.Length - 1
-            status = Split(aufteilung(Variable_1), "; ")
+        For i = 0 To aufteilung.Length - 1
+            status = Split(aufteilung(i), "; ")
             If status(1) = "Unchecked" Then Liste.Items.Add(status(0), False)
         Next
 
