@@ -1161,8 +1161,8 @@ Public Class i68GameManager
     ''' </summary>
     Public Function LoadTeamListfromEAExportedTable(ByVal Path As String, ByVal QueryFilter As String, ByVal CountryFilter As String) As Boolean
         Try
-            Dim FifaCountriesTable As New TXTFile()
-            With FifaCountriesTable
+            Dim FifaTeamsTable As New TXTFile()
+            With FifaTeamsTable
                 .Path = Path
                 .FileName = "teams.txt"
                 .EncodingSet = "unicode"
@@ -1184,7 +1184,7 @@ Public Class i68GameManager
                 .EncodingSet = "unicode"
                 .LoadTable()
             End With
-            Dim TeamsDV As New DataView(FifaCountriesTable.Table)
+            Dim TeamsDV As New DataView(FifaTeamsTable.Table)
             TeamsDV.RowFilter = QueryFilter
             TeamsDV.Sort = "teamname ASC"
             TeamsDV.RowStateFilter = DataViewRowState.CurrentRows
