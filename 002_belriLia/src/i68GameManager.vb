@@ -335,7 +335,6 @@ Public Class i68GameManager
     ''' Nothing means an error after alert 45.
     ''' </summary>
     Public Function FindFifaFiles(ByVal FileName As String) As ArrayList
-        Dim FifaFSManager As New FifaFSWorker
         Dim FifaTXTFile As New TXTFile
         Dim FifaFilesList As New ArrayList
         Dim TXTFilesList As New ArrayList
@@ -373,7 +372,6 @@ Public Class i68GameManager
     ''' Same search as FindFifaFiles, returned as PatchFile records.
     ''' </summary>
     Public Function FindFifaEAFiles(ByVal SearchingName As String) As List(Of i68FifaForm.PatchFile)
-        Dim FifaFSManager As New FifaFSWorker
         Dim FifaTXTFile As New TXTFile
         Dim FifaFilesList As New List(Of i68FifaForm.PatchFile)
         Dim TXTFilesList As New ArrayList
