@@ -806,9 +806,9 @@ Public Class i68GameManager
     Public Function GetFifaFilesList()
         Dim FifaFSManager As New FifaFSWorker
         Try
-            Dim EDBFilesList As New ArrayList
-            If i68Functions.CreatePathFilesList(GamePath & "\Game", ".bh", EDBFilesList) Then
-                For Each s As String In EDBFilesList
+            Dim BHFilesList As New ArrayList
+            If i68Functions.CreatePathFilesList(GamePath & "\Game", ".bh", BHFilesList) Then
+                For Each s As String In BHFilesList
                     With FifaFSManager
                         .ProgramPath = ResourcesPath
                         .FifaPath = GamePath & "\game\"
