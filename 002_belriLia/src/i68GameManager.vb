@@ -1631,7 +1631,6 @@ Public Class i68GameManager
             TeamsDV.Sort = "teamname ASC"
             TeamsDV.RowStateFilter = DataViewRowState.CurrentRows
 
-            Dim t As FifaTeam
             Teams.Clear()
             For Each TeamRow As DataRowView In TeamsDV
                 Dim Team As New FifaTeam
@@ -1646,11 +1645,8 @@ Public Class i68GameManager
                 Dim Final As New List(Of FifaTeam)
                 For Each team In Teams
                     If SelectedCountry.ID = 0 Or SelectedCountry.ID = team.CountryID Then
-                        t = New FifaTeam
-                        ' t receives the same object as team, so Final holds the Teams objects
-                        ' themselves, not copies.
-                        t = team
-                        Final.Add(t)
+                        ' Final holds the Teams objects themselves, not copies.
+                        Final.Add(team)
                     Else
                         ' 502 also keeps teams of nation IDs 63, 65, 66, 68, 72 and 85; 501 keeps
                         ' nothing beyond exact matches.
@@ -1663,9 +1659,7 @@ Public Class i68GameManager
                                 team.CountryID = 66 Or
                                 team.CountryID = 68 Or
                                 team.CountryID = 72 Then
-                                    t = New FifaTeam
-                                    t = team
-                                    Final.Add(t)
+                                    Final.Add(team)
                                 Else
 
                                 End If
