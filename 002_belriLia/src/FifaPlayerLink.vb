@@ -46,7 +46,7 @@ Public Class FifaPlayerLink
         Dim Records As DataRow()
         Dim Index As Integer
         Records = i68GameManager.Database.Tables("teamplayerlinks").Select(CoreSearch)
-        Index = CInt(i68GameManager.Database.Tables("teamplayerlinks").Rows.IndexOf(Records(0)))
+        Index = i68GameManager.Database.Tables("teamplayerlinks").Rows.IndexOf(Records(0))
 
         i68GameManager.Database.Tables("teamplayerlinks").Rows(Index)("jerseynumber") = PlayerJerseyNumber
         i68GameManager.Database.Tables("teamplayerlinks").Rows(Index)("position") = PlayerPosition

@@ -24,7 +24,7 @@ Public Class FifaReferee
 
         Records = i68GameManager.Database.Tables("Referee").Select(CoreSearch)
         If Records.Length > 0 Then
-            Index = CInt(i68GameManager.Database.Tables("Referee").Rows.IndexOf(Records(0)))
+            Index = i68GameManager.Database.Tables("Referee").Rows.IndexOf(Records(0))
             ' A DBNull cell makes CStr or CInt throw InvalidCastException, and nothing here
             ' catches it.
             Firstname = CStr(i68GameManager.Database.Tables("Referee").Rows(Index)("firstname"))
