@@ -1823,8 +1823,8 @@ jump:
             n.PlayerJerseyNumber = CInt(r.Item("jerseynumber"))
             n.KeyID = counter
             nlist.Add(n)
-            Bar.StepMinimum = 0 + CDbl(counter) / CDbl(count) * 50
-            Bar.StepMaximum = 1 + CDbl(counter) / CDbl(count) * 50
+            Bar.StepMinimum = 0 + counter / count * 50
+            Bar.StepMaximum = 1 + counter / count * 50
             counter += 1
         Next
         ' Unsorted view, so the links are written back in the table's own row order.
@@ -1836,8 +1836,8 @@ jump:
             r.Item("playerid") = nlist(counter).PlayerID
             r.Item("position") = nlist(counter).PlayerPosition
             r.Item("jerseynumber") = nlist(counter).PlayerJerseyNumber
-            Bar.StepMinimum = 50 + CDbl(counter) / CDbl(count) * 50
-            Bar.StepMaximum = 51 + CDbl(counter) / CDbl(count) * 50
+            Bar.StepMinimum = 50 + counter / count * 50
+            Bar.StepMaximum = 51 + counter / count * 50
             counter += 1
         Next
         dset.AcceptChanges()
