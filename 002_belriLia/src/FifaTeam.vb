@@ -173,8 +173,7 @@ Public Class FifaTeam
         If kFile Is Nothing Then Return Nothing
         Dim kDDSFile As DdsFile
         kDDSFile = New DdsFile(kFile)
-        Dim kBitmap As Bitmap = kDDSFile.GetBitmap()
-        Return kBitmap
+        Return kDDSFile.GetBitmap()
     End Function
 
     ''' <summary>
@@ -243,8 +242,7 @@ Public Class FifaTeam
         Dim kFifaFile As FifaFile = kBigFile.GetFirstDds()
         If kFifaFile Is Nothing Then Return Nothing
         Dim kDDSFile As New DdsFile(kFifaFile)
-        Dim kBitmap As Bitmap = kDDSFile.GetBitmap()
-        Return kBitmap
+        Return kDDSFile.GetBitmap()
     End Function
     ''' <summary>
     ''' Gets the small logo of the Team
