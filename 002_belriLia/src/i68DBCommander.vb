@@ -1658,7 +1658,6 @@ jump:
         If Not myReturnFile.Read(myCommandContainerList) Then Exit Sub
         WriteLogLine(updating)
         For Each CommandLine As String In myCommandContainerList
-            Dim command As String = Left(CommandLine, 16)
             Select Case Left(CommandLine, 16).ToLower
                 Case "assignplayerboot"
                     Dim operationparameters As New List(Of Integer)
