@@ -650,7 +650,7 @@ Partial Public Class i68FifaForm
 #Region "-Public-Functions-"
 
 
-    Function BrowseGamePath(ByVal Kunta As Integer) As Boolean
+    Function BrowseGamePath(ByVal Attempt As Integer) As Boolean
 
         Dim tmpINI As INIFile = LanguageReader
         tmpINI.SectionName = "MainWords"
@@ -684,9 +684,9 @@ Partial Public Class i68FifaForm
                     GamePath = tmpDialog.SelectedPath
                     Return True
                 Else
-                    ' Kunta = 0 shows alert 5 for a folder without the data file. Any other
+                    ' Attempt 0 shows alert 5 for a folder without the data file. Any other
                     ' value fails silently.
-                    If Kunta = 0 Then Manager.ShowAlertMessage(5, "")
+                    If Attempt = 0 Then Manager.ShowAlertMessage(5, "")
                     Return False
                 End If
             Else
