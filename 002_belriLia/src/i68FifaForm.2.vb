@@ -694,7 +694,7 @@ Partial Public Class i68FifaForm
             End If
         Finally
             ' Disposes the dialog on every return path, including cancel and exceptions.
-            If Not tmpDialog Is Nothing Then DirectCast(tmpDialog, IDisposable).Dispose()
+            If Not tmpDialog Is Nothing Then tmpDialog.Dispose()
         End Try
     End Function
 
