@@ -264,98 +264,98 @@ Partial Public Class i68FifaForm
                 IsMultiThreadingEnabled = True
         End Select
 
-        Dim ErrorString As String = ""
-        Dim FileName As INIFile = LanguageReader
-        FileName.SectionName = "StatusStrings"
+        Dim outString As String = ""
+        Dim tmpINI As INIFile = LanguageReader
+        tmpINI.SectionName = "StatusStrings"
 
         Select Case Me.CurrentStatus
             ' Each branch reads its key from the StatusStrings section, and an empty result
             ' falls back to the built-in English text.
             Case FormStatusModes.Waiting
-                FileName.KeyName = "Waiting"
-                ErrorString = FileName.ReadKey
-                If ErrorString <> "" Then
-                    StatusLabelText = ErrorString
+                tmpINI.KeyName = "Waiting"
+                outString = tmpINI.ReadKey
+                If outString <> "" Then
+                    StatusLabelText = outString
                 Else
                     StatusLabelText = "Ready to work!"
                 End If
                 Me.Cursor = Cursors.Default
 
             Case FormStatusModes.Working
-                FileName.KeyName = "Working"
-                ErrorString = FileName.ReadKey
-                If ErrorString <> "" Then
-                    StatusLabelText = ErrorString
+                tmpINI.KeyName = "Working"
+                outString = tmpINI.ReadKey
+                If outString <> "" Then
+                    StatusLabelText = outString
                 Else
                     StatusLabelText = "Working..."
                 End If
                 Me.Cursor = Cursors.WaitCursor
 
             Case FormStatusModes.Opening
-                FileName.KeyName = "Opening"
-                ErrorString = FileName.ReadKey
-                If ErrorString <> "" Then
-                    StatusLabelText = ErrorString
+                tmpINI.KeyName = "Opening"
+                outString = tmpINI.ReadKey
+                If outString <> "" Then
+                    StatusLabelText = outString
                 Else
                     StatusLabelText = "Opening environment..."
                 End If
                 Me.Cursor = Cursors.AppStarting
 
             Case FormStatusModes.Closing
-                FileName.KeyName = "Closing"
-                ErrorString = FileName.ReadKey
-                If ErrorString <> "" Then
-                    StatusLabelText = ErrorString
+                tmpINI.KeyName = "Closing"
+                outString = tmpINI.ReadKey
+                If outString <> "" Then
+                    StatusLabelText = outString
                 Else
                     StatusLabelText = "Closing environment..."
                 End If
                 Me.Cursor = Cursors.WaitCursor
 
             Case FormStatusModes.Reading
-                FileName.KeyName = "Reading"
-                ErrorString = FileName.ReadKey
-                If ErrorString <> "" Then
-                    StatusLabelText = ErrorString
+                tmpINI.KeyName = "Reading"
+                outString = tmpINI.ReadKey
+                If outString <> "" Then
+                    StatusLabelText = outString
                 Else
                     StatusLabelText = "Wait..."
                 End If
                 Me.Cursor = Cursors.WaitCursor
 
             Case FormStatusModes.Writing
-                FileName.KeyName = "Writing"
-                ErrorString = FileName.ReadKey
-                If ErrorString <> "" Then
-                    StatusLabelText = ErrorString
+                tmpINI.KeyName = "Writing"
+                outString = tmpINI.ReadKey
+                If outString <> "" Then
+                    StatusLabelText = outString
                 Else
                     StatusLabelText = "Wait..."
                 End If
                 Me.Cursor = Cursors.WaitCursor
 
             Case FormStatusModes.Loading
-                FileName.KeyName = "Loading"
-                ErrorString = FileName.ReadKey
-                If ErrorString <> "" Then
-                    StatusLabelText = ErrorString
+                tmpINI.KeyName = "Loading"
+                outString = tmpINI.ReadKey
+                If outString <> "" Then
+                    StatusLabelText = outString
                 Else
                     StatusLabelText = "Wait..."
                 End If
                 Me.Cursor = Cursors.AppStarting
 
             Case FormStatusModes.Initializing
-                FileName.KeyName = "Initializing"
-                ErrorString = FileName.ReadKey
-                If ErrorString <> "" Then
-                    StatusLabelText = ErrorString
+                tmpINI.KeyName = "Initializing"
+                outString = tmpINI.ReadKey
+                If outString <> "" Then
+                    StatusLabelText = outString
                 Else
                     StatusLabelText = "Starting application..."
                 End If
                 Me.Cursor = Cursors.AppStarting
 
             Case Else
-                FileName.KeyName = "ModeError"
-                ErrorString = FileName.ReadKey
-                If ErrorString <> "" Then
-                    StatusLabelText = ErrorString
+                tmpINI.KeyName = "ModeError"
+                outString = tmpINI.ReadKey
+                If outString <> "" Then
+                    StatusLabelText = outString
                 Else
                     StatusLabelText = "Status mode error!"
                 End If
@@ -364,13 +364,13 @@ Partial Public Class i68FifaForm
         End Select
 
         If CurrentStatus = FormStatusModes.Waiting Then
-            FileName.SectionName = "MainWords"
-            FileName.KeyName = "CurrentOperation"
+            tmpINI.SectionName = "MainWords"
+            tmpINI.KeyName = "CurrentOperation"
             If isWorkInterrupted Then
-                FileName.KeyName = "WorkInterrupted"
-                ErrorString = FileName.ReadKey
-                If ErrorString <> "" Then
-                    MainLabelText = ErrorString
+                tmpINI.KeyName = "WorkInterrupted"
+                outString = tmpINI.ReadKey
+                If outString <> "" Then
+                    MainLabelText = outString
                 Else
                     MainLabelText = "Operation aborted."
                 End If
@@ -378,10 +378,10 @@ Partial Public Class i68FifaForm
             ' Checked after the interrupted case, so if both flags are set the completed
             ' message wins.
             If isWorkCompleted Then
-                FileName.KeyName = "WorkCompleted"
-                ErrorString = FileName.ReadKey
-                If ErrorString <> "" Then
-                    MainLabelText = ErrorString
+                tmpINI.KeyName = "WorkCompleted"
+                outString = tmpINI.ReadKey
+                If outString <> "" Then
+                    MainLabelText = outString
                 Else
                     MainLabelText = "Operation completed."
                 End If
@@ -389,15 +389,15 @@ Partial Public Class i68FifaForm
         End If
 
         If CurrentStatus = FormStatusModes.Initializing Or CurrentStatus = FormStatusModes.Waiting Then
-            FileName.SectionName = "MainWords"
-            FileName.KeyName = "CurrentOperation"
-            ErrorString = FileName.ReadKey
-            If ErrorString = "" Then ErrorString = "Current operation"
-            CurrentOperationLabelText = ErrorString
+            tmpINI.SectionName = "MainWords"
+            tmpINI.KeyName = "CurrentOperation"
+            outString = tmpINI.ReadKey
+            If outString = "" Then outString = "Current operation"
+            CurrentOperationLabelText = outString
         End If
 
         ' This clears only the local variable. LanguageReader itself is left as it is.
-        FileName = Nothing
+        tmpINI = Nothing
 
 
         SetControls()
