@@ -402,7 +402,6 @@ GoOut:
         End If
 
         If Me.DesignMode = False Then
-            Dim myFile As String = Manager.ServicePath & "\" & Application.ProductName & ".log"
             ' Append is False, so each start replaces the previous run's log. Later lines go
             ' through WriteLogLine.
             Dim logWriter As New StreamWriter(Manager.ServicePath & "\" & Application.ProductName & ".log", False)
