@@ -101,9 +101,9 @@ Partial Public Class i68FifaForm
             End If
 
             ' The bounds are set before the skip checks, so skipped files still advance the bar.
-            bbBar.StepMinimum = CInt((count * ProgStep))
+            bbBar.StepMinimum = CInt(count * ProgStep)
             count = count + 1
-            bbBar.StepMaximum = CInt((count * ProgStep))
+            bbBar.StepMaximum = CInt(count * ProgStep)
 
             If PF.IsUnknownFile Or PF.IsAmbiguous Then
                 Continue For
