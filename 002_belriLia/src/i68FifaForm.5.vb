@@ -448,7 +448,7 @@ Partial Public Class i68FifaForm
             Else
                 ' Without an open database, teams come from the exported table in the service
                 ' folder.
-                Manager.LoadTeamListfromEAExportedTable(Manager.ServicePath, "", CStr(0))
+                Manager.LoadTeamListfromEAExportedTable(Manager.ServicePath, "", "0")
                 LoadFrom = ListLoadFrom2
             End If
 
