@@ -402,8 +402,6 @@ Partial Public Class i68FifaForm
 
             Dim LoadFrom As String
 
-            Dim CanUsePelderel As Boolean = False
-
             ' With no open database nothing is loaded here, and Manager.Players is returned as it
             ' already stands.
             If Manager.DatabaseIsOpen Then
@@ -593,8 +591,6 @@ Partial Public Class i68FifaForm
             If isWorkInterrupted = True Then
                 Exit Sub
             End If
-
-            Dim curGmV As i68GameManager.GameVersions = Manager.GameVersionOn
 
             i68GameManager.SelterelEnvironment = New FifaLibrary.FifaEnvironment
             ' A Nothing result means the archive table could not be built, and the application
