@@ -175,13 +175,13 @@ Public Module i68Functions
     ''' .Days.
     ''' </summary>
     Public Function ConvertDatetoGregorianCounter(ByVal DDay As Date) As Integer
-        Dim nowforsure As New DateTime(1582, 10, 14, New GregorianCalendar())
-        Return (DDay - nowforsure).Days
+        Dim referenceDate As New DateTime(1582, 10, 14, New GregorianCalendar())
+        Return (DDay - referenceDate).Days
     End Function
 
     Public Function ConvertGregorianCountertoDate(ByVal GregCounter As Integer) As Date
-        Dim nowforsure As New DateTime(1582, 10, 14, New GregorianCalendar())
-        Return nowforsure.AddDays(GregCounter)
+        Dim referenceDate As New DateTime(1582, 10, 14, New GregorianCalendar())
+        Return referenceDate.AddDays(GregCounter)
     End Function
     Public Function ShowWebPage(ByVal Address As String) As Boolean
 
