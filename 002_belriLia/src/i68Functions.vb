@@ -879,7 +879,7 @@ Public Module i68Functions
         Dim x As Integer = Index
         Dim stopSearch As Boolean
 
-        Dim other As String = StringtoSearch.ToLower()
+        Dim searchText As String = StringtoSearch.ToLower()
 
 
         'If the string is invalid must returns false
@@ -894,7 +894,7 @@ Public Module i68Functions
         While stopSearch = False And x <= List.Items.Count - 1
             Dim current As String = List.Items.Item(x).ToString.ToLower
 
-            If other = current OrElse current.IndexOf(other) >= 0 Then
+            If searchText = current OrElse current.IndexOf(searchText) >= 0 Then
                 If Not found Then
                     found = True
                     Index = x
