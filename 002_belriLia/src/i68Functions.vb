@@ -239,7 +239,7 @@ Public Module i68Functions
     Public Function StartDosProcess(ByVal ProgramName As String, ByVal WorkingPath As String, ByVal myWindow As Object) As Boolean
 
         Dim myPid As New Process
-        Dim ParentHandle As IntPtr
+        Dim DosHandle As IntPtr
         Dim myPidHandle As Integer
 
         Dim MainWindowSize As Rectangle
@@ -255,9 +255,9 @@ Public Module i68Functions
         'Adjust position and size
         Threading.Thread.Sleep(20)
         Application.DoEvents()
-        ParentHandle = myPid.MainWindowHandle
+        DosHandle = myPid.MainWindowHandle
         ' myWindow is late bound and must expose Handle, Width and Height.
-        SetParent(ParentHandle, myWindow.Handle)
+        SetParent(DosHandle, myWindow.Handle)
         myPidHandle = myPid.MainWindowHandle
 
         MainWindowSize = New Rectangle
