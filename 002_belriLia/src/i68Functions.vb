@@ -826,8 +826,6 @@ Public Module i68Functions
                 Else
                     If numberFound <> "" Then
                         'Parse the string number
-                        Dim intNumVal As Integer = Nothing
-                        myIntVal = intNumVal
                         Int32.TryParse(numberFound, myIntVal)
                         myNumberList.Add(myIntVal)
                         numberFound = ""
@@ -838,8 +836,6 @@ Public Module i68Functions
 
             If numberFound <> "" Then
                 'Parse the string number
-                Dim intNumVal As Integer = Nothing
-                myVal = intNumVal
                 Int32.TryParse(numberFound, myVal)
                 myNumberList.Add(myVal)
                 numberFound = ""
