@@ -14,7 +14,7 @@ Public Class i68ActiveLabel
 
 #Region "Properties"
 
-    Private StoredlBackcolor As Color
+    Private StoredBackcolor As Color
     Private StoredForeColor As Color
 
     Public Property HoverBackcolor As Color
@@ -46,7 +46,7 @@ Public Class i68ActiveLabel
             ' Remember the colours in use so OnMouseLeave can restore them after the hover colours
             ' replace them.
             If (StoredForeColor <> ForeColor) Then StoredForeColor = ForeColor
-            If (StoredlBackcolor <> BackColor) Then StoredlBackcolor = BackColor
+            If (StoredBackcolor <> BackColor) Then StoredBackcolor = BackColor
             Me.ForeColor = HoverForeColor
             Me.BackColor = HoverBackcolor
             Me.Invalidate()
@@ -57,7 +57,7 @@ Public Class i68ActiveLabel
         MyBase.OnMouseLeave(e)
         If (IsMouseActive) Then
             Me.ForeColor = StoredForeColor
-            Me.BackColor = StoredlBackcolor
+            Me.BackColor = StoredBackcolor
             Me.Invalidate()
         End If
     End Sub
@@ -76,7 +76,7 @@ Public Class i68ActiveLabel
         ' Seed the stored colours so a leave without a prior hover restores these constructor
         ' colours.
         StoredForeColor = Me.ForeColor
-        StoredlBackcolor = Me.BackColor
+        StoredBackcolor = Me.BackColor
 
     End Sub
 
