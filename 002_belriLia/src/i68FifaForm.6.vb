@@ -66,10 +66,10 @@ Partial Public Class i68FifaForm
         bbBar.Delay = 80
         bbBar.Maximum = FilesNameList.Count
 
-        ' cYear goes up for skipped files too, so the progress step always matches the file's
+        ' fileIndex goes up for skipped files too, so the progress step always matches the file's
         ' place in FilesNameList. For example, the third file gets step 2 to 3 out of
         ' FilesNameList.Count.
-        Dim cYear As Integer = 0
+        Dim fileIndex As Integer = 0
         Dim isPatchFile As Boolean
         Dim unifiedPath As String
         For Each tmpBigFile As String In FilesNameList
@@ -77,8 +77,8 @@ Partial Public Class i68FifaForm
             ' Checked before the step range is moved, so an interrupt leaves the bar at the last
             ' file processed.
             If isWorkInterrupted Then Exit For
-            bbBar.StepMinimum = cYear
-            bbBar.StepMaximum = cYear + 1
+            bbBar.StepMinimum = fileIndex
+            bbBar.StepMaximum = fileIndex + 1
 
             'se patch o se un file di quelli selezionati (BH Selection)
             isPatchFile = False
@@ -87,7 +87,7 @@ Partial Public Class i68FifaForm
             ' zero result means the marker is absent.
             If InStr(Path.GetFileNameWithoutExtension(FileName), "patch") <> 0 Then
                 If Not isBHSelected(11) Then
-                    cYear += 1
+                    fileIndex += 1
                     Continue For
                 Else
                     isPatchFile = True
@@ -96,7 +96,7 @@ Partial Public Class i68FifaForm
 
             If InStr(Path.GetFileNameWithoutExtension(FileName), "data0") <> 0 Then
                 If Not isBHSelected(0) Then
-                    cYear += 1
+                    fileIndex += 1
                     Continue For
                 Else
                     isPatchFile = True
@@ -105,7 +105,7 @@ Partial Public Class i68FifaForm
 
             If InStr(Path.GetFileNameWithoutExtension(FileName), "data1") <> 0 Then
                 If Not isBHSelected(1) Then
-                    cYear += 1
+                    fileIndex += 1
                     Continue For
                 Else
                     isPatchFile = True
@@ -114,7 +114,7 @@ Partial Public Class i68FifaForm
 
             If InStr(Path.GetFileNameWithoutExtension(FileName), "data2") <> 0 Then
                 If Not isBHSelected(2) Then
-                    cYear += 1
+                    fileIndex += 1
                     Continue For
                 Else
                     isPatchFile = True
@@ -123,7 +123,7 @@ Partial Public Class i68FifaForm
 
             If InStr(Path.GetFileNameWithoutExtension(FileName), "data3") <> 0 Then
                 If Not isBHSelected(3) Then
-                    cYear += 1
+                    fileIndex += 1
                     Continue For
                 Else
                     isPatchFile = True
@@ -132,7 +132,7 @@ Partial Public Class i68FifaForm
 
             If InStr(Path.GetFileNameWithoutExtension(FileName), "data4") <> 0 Then
                 If Not isBHSelected(4) Then
-                    cYear += 1
+                    fileIndex += 1
                     Continue For
                 Else
                     isPatchFile = True
@@ -141,7 +141,7 @@ Partial Public Class i68FifaForm
 
             If InStr(Path.GetFileNameWithoutExtension(FileName), "data5") <> 0 Then
                 If Not isBHSelected(5) Then
-                    cYear += 1
+                    fileIndex += 1
                     Continue For
                 Else
                     isPatchFile = True
@@ -150,7 +150,7 @@ Partial Public Class i68FifaForm
 
             If InStr(Path.GetFileNameWithoutExtension(FileName), "data6") <> 0 Then
                 If Not isBHSelected(6) Then
-                    cYear += 1
+                    fileIndex += 1
                     Continue For
                 Else
                     isPatchFile = True
@@ -159,7 +159,7 @@ Partial Public Class i68FifaForm
 
             If InStr(Path.GetFileNameWithoutExtension(FileName), "data7") <> 0 Then
                 If Not isBHSelected(7) Then
-                    cYear += 1
+                    fileIndex += 1
                     Continue For
                 Else
                     isPatchFile = True
@@ -168,7 +168,7 @@ Partial Public Class i68FifaForm
 
             If InStr(Path.GetFileNameWithoutExtension(FileName), "datax") <> 0 Then
                 If Not isBHSelected(8) Then
-                    cYear += 1
+                    fileIndex += 1
                     Continue For
                 Else
                     isPatchFile = True
@@ -177,7 +177,7 @@ Partial Public Class i68FifaForm
 
             If InStr(Path.GetFileNameWithoutExtension(FileName), "head") <> 0 Then
                 If Not isBHSelected(9) Then
-                    cYear += 1
+                    fileIndex += 1
                     Continue For
                 Else
                     isPatchFile = True
@@ -186,7 +186,7 @@ Partial Public Class i68FifaForm
 
             If InStr(Path.GetFileNameWithoutExtension(FileName), "card") <> 0 Then
                 If Not isBHSelected(10) Then
-                    cYear += 1
+                    fileIndex += 1
                     Continue For
                 Else
                     isPatchFile = True
@@ -195,30 +195,30 @@ Partial Public Class i68FifaForm
 
             ' locale is never rebuilt, whatever flags are selected.
             If Path.GetFileNameWithoutExtension(FileName) = "locale" Then
-                cYear += 1
+                fileIndex += 1
                 Continue For
             End If
 
             'se siamo in game, salta tutto quanto non della cartella artworks
             unifiedPath = (Path.GetDirectoryName(FileName)).ToLower
             If InStr(unifiedPath, "data\ui\artassets\") <> 0 Then
-                cYear += 1
+                fileIndex += 1
                 Continue For
             End If
 
             If InStr(unifiedPath, "data\sceneassets\") <> 0 Then
-                cYear += 1
+                fileIndex += 1
                 Continue For
             End If
 
             If InStr(unifiedPath, "data\ui\game\") <> 0 Then
-                cYear += 1
+                fileIndex += 1
                 Continue For
             End If
             
             'se patch e check non true, salta
             If Not isPatchFile And Not isBHSelected(12) Then 'check
-                cYear += 1
+                fileIndex += 1
                 Continue For
             End If
 
@@ -238,7 +238,7 @@ Partial Public Class i68FifaForm
                 WriteLogLine(RegenerationFailedPhrase)
             End If
 
-            cYear += 1
+            fileIndex += 1
         Next
 
         WriteLogLine("***************************")
@@ -330,22 +330,22 @@ Partial Public Class i68FifaForm
         Next
 
         'carico i file bh originali
-        Dim cYear As Integer = 0
+        Dim fileIndex As Integer = 0
         For Each tmpStr As String In BHFileList
 
             If isWorkInterrupted Then Exit For
 
-            bbBar.StepMinimum = cYear
-            bbBar.StepMaximum = cYear + 1
+            bbBar.StepMinimum = fileIndex
+            bbBar.StepMaximum = fileIndex + 1
 
-            ' The selection flag is looked up by cYear and not by the file's name.
-            If Not isBHSelected(cYear) Then
-                cYear += 1
+            ' The selection flag is looked up by fileIndex and not by the file's name.
+            If Not isBHSelected(fileIndex) Then
+                fileIndex += 1
                 Continue For
             End If
 
             'passo il nuovo nome file anno alla progress bar
-            CurrentOperationLabelText = AnalyzingPhrase & " data" & cYear.ToString & ".big"
+            CurrentOperationLabelText = AnalyzingPhrase & " data" & fileIndex.ToString & ".big"
             WriteLogLine(bbBar.LabelText)
 
             'procedo a copiare i file originali in GameData
@@ -358,7 +358,7 @@ Partial Public Class i68FifaForm
                 isWorkInterrupted = True
                 Exit For
             End If
-            cYear += 1
+            fileIndex += 1
         Next
 
         WriteLogLine("***************************")
