@@ -321,7 +321,6 @@ Partial Public Class i68FifaForm
             ' taken. File.Copy without overwrite would throw on an existing file.
             If Not File.Exists(bakBHFile) Then
                 File.Copy(tmpStr, bakBHFile)
-                Dim originBIG As String = Path.GetDirectoryName(tmpStr) + "\" + Path.GetFileNameWithoutExtension(tmpStr) + ".big"
             End If
 
             'faccio in modo da cancellare l'attributo in hidden e rimetterglielo
