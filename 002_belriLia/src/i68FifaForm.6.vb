@@ -739,7 +739,7 @@ Partial Public Class i68FifaForm
                 MainLabelText = PSNotConnectedPhrase
                 Exit Sub
             End If
-        Catch exann As Exception
+        Catch ex As Exception
             Sentinel.ShowMessage(133)
             WriteLogLine(PSNotConnectedPhrase)
             MainLabelText = PSNotConnectedPhrase
