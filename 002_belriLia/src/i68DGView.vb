@@ -185,18 +185,18 @@ Public Class i68DGView
 
     Public Sub CutSelection()
 
-        Dim tgv As DataGridViewCell
+        Dim cell As DataGridViewCell
 
         If GetCellCount(DataGridViewElementStates.Selected) > 0 Then
-            For Each tgv In Me.SelectedCells
+            For Each cell In Me.SelectedCells
                 Try
                     ' NullValue is never assigned, so each cell gets its type's conversion of
                     ' Nothing. If that conversion throws, the cell gets 0.
-                    tgv.Value = Convert.ChangeType(NullValue, tgv.ValueType)
+                    cell.Value = Convert.ChangeType(NullValue, cell.ValueType)
                 Catch ex As Exception
-                    tgv.Value = 0
+                    cell.Value = 0
                 End Try
-            Next tgv
+            Next cell
         End If
 
     End Sub
