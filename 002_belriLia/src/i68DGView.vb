@@ -416,7 +416,7 @@ Public Class i68DGView
         Dim cRowString As String
         ' This local ActiveColumn hides the property, so pasting never changes the active column
         ' header colour.
-        Dim cColLoop, ActiveColumn, ActiveRow, cColCounter As Integer
+        Dim cColLoop, ActiveColumn, ActiveRow, cCrIndex As Integer
 
         If GetCellCount(DataGridViewElementStates.Selected) > 0 Then
 
@@ -439,8 +439,8 @@ Public Class i68DGView
 
                             ' Windows clipboard text ends lines with CR LF. Splitting on LF leaves
                             ' the CR on the last field, so it is removed here.
-                            cColCounter = cColsArray(cColLoop).IndexOf(ControlChars.Cr)
-                            If cColCounter >= 0 Then cColsArray(cColLoop) = cColsArray(cColLoop).Substring(0).Replace(vbCr, "")
+                            cCrIndex = cColsArray(cColLoop).IndexOf(ControlChars.Cr)
+                            If cCrIndex >= 0 Then cColsArray(cColLoop) = cColsArray(cColLoop).Substring(0).Replace(vbCr, "")
 
                             ' Each field is converted to the cell's ValueType. A field that cannot
                             ' be converted throws out of this method, and cells written before it
