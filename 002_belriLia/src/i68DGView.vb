@@ -394,7 +394,7 @@ Public Class i68DGView
 
                 Case Else
                     If Debugger.IsAttached Then Stop
-                    MsgBox(cDataColName.ToString)
+                    MsgBox(cDataColName)
 
             End Select
 
@@ -440,7 +440,7 @@ Public Class i68DGView
                             ' Windows clipboard text ends lines with CR LF. Splitting on LF leaves
                             ' the CR on the last field, so it is removed here.
                             cCrIndex = cColsArray(cColLoop).IndexOf(ControlChars.Cr)
-                            If cCrIndex >= 0 Then cColsArray(cColLoop) = cColsArray(cColLoop).Substring(0).Replace(vbCr, "")
+                            If cCrIndex >= 0 Then cColsArray(cColLoop) = cColsArray(cColLoop).Replace(vbCr, "")
 
                             ' Each field is converted to the cell's ValueType. A field that cannot
                             ' be converted throws out of this method, and cells written before it
