@@ -338,13 +338,13 @@ Public Class i68DGView
                         cTestValue = cDataMaxValue
 
                         ' Select Case
-                        If cTestValue <= 255 Then
+                        If cTestValue <= Byte.MaxValue Then
                             _ColumnsDataDescription(cDC.Ordinal) = "Byte"
 
-                        ElseIf cTestValue >= 256 AndAlso cTestValue <= 32767 Then
+                        ElseIf cTestValue >= 256 AndAlso cTestValue <= Int16.MaxValue Then
                             _ColumnsDataDescription(cDC.Ordinal) = "Int16"
 
-                        ElseIf cTestValue >= 32768 AndAlso cTestValue <= 2147483647 Then
+                        ElseIf cTestValue >= 32768 AndAlso cTestValue <= Int32.MaxValue Then
                             _ColumnsDataDescription(cDC.Ordinal) = "Int32"
 
                         Else
