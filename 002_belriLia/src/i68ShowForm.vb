@@ -335,7 +335,7 @@ Public Class i68ShowForm
                     If Me.Image.Height > Me.picbox.Height Then Me.Image = i68Functions.ResizeImageHeight(Me.Image, CInt((Me.picbox.Height * 98) / 100))
                     If Me.Image.Width > Me.picbox.Width Then Me.Image = i68Functions.ResizeImageWidth(Me.Image, CInt((Me.picbox.Width * 98) / 100))
                     Me.ImageLayout = Windows.Forms.ImageLayout.Center
-                    Me.picbox.BackgroundImage = CType(Me.Image, System.Drawing.Image)
+                    Me.picbox.BackgroundImage = Me.Image
                 Else
                     Me.ImageLayout = Windows.Forms.ImageLayout.Stretch
                     Me.picbox.BackgroundImage = i68Functions.LoadAndFreeImage(Me.CurrentFileName)
