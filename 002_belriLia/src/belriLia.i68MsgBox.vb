@@ -324,9 +324,6 @@ Public Class i68MsgBox
 
     'DrawArea
     Private Sub DrawArea(ByVal g As Graphics, ByVal rectangle As Rectangle)
-        Dim original As Rectangle
-        original = rectangle
-
         ' LinearGradientBrush throws on a zero-width or zero-height rectangle, so each side is
         ' kept at 1 or more.
         If rectangle.Width = 0 Then
@@ -360,8 +357,7 @@ Public Class i68MsgBox
         Dim pevent As PaintEventArgs
         ' Draws on a Graphics made from the window handle, which this method creates and must
         ' dispose.
-        Dim pint As IntPtr = Handle
-        g = Graphics.FromHwnd(pint)
+        g = Graphics.FromHwnd(Handle)
         pevent = New PaintEventArgs(g, rectangle)
 
         ' ControlPaint.DrawBorder takes left, top, right, bottom; light left and top edges with
