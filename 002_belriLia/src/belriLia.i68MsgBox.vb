@@ -21,7 +21,7 @@ Public Class i68MsgBox
     'Styles
     Public Enum DialogStyle
         ''' <summary>
-        ''' SetControlsStyle reads these members as their numbers 0 to 11, so keep this order.
+        ''' SetControlsStyle picks these members by ranges in this order, so keep this order.
         ''' </summary>
         Information
         Alert
@@ -389,25 +389,25 @@ Public Class i68MsgBox
         ' text boxes at Top 122.
         TopPaddingPercentValue = 0.65F
 
-        ' Cases match DialogStyle by number (0–3 OK-only, 4–6 Yes/No, 7–9 Yes/No/Cancel, 10
+        ' Cases take DialogStyle ranges (0–3 OK-only, 4–6 Yes/No, 7–9 Yes/No/Cancel, 10
         ' GenericInput, 11 RangeInput), so reordering that enum changes every dialog's colour and
         ' layout. Any other value leaves MasterColor and the button positions unset.
         Select Case style
             ' BlockingError (3) uses the same red as Exception (2).
-            Case 0 To 3 'Message Boxes
-                If style = 0 Then MasterColor = colorGreen
-                If style = 1 Then MasterColor = colorYellow
-                If style = 2 Or style = 3 Then MasterColor = colorRed
+            Case DialogStyle.Information To DialogStyle.BlockingError 'Message Boxes
+                If style = DialogStyle.Information Then MasterColor = colorGreen
+                If style = DialogStyle.Alert Then MasterColor = colorYellow
+                If style = DialogStyle.Exception Or style = DialogStyle.BlockingError Then MasterColor = colorRed
 
                 ' With Height 230 and Width 410: Top = 230 * 0.65 = 149.5, rounded to 150; Width =
                 ' 82; Left = 164, which centres the button.
                 OkButton.Top = Height * TopPaddingPercentValue
                 OkButton.Width = Width / 5
                 OkButton.Left = Width / 5 * 2
-            Case 4 To 6 'Question
-                If style = 4 Then MasterColor = colorGreen
-                If style = 5 Then MasterColor = colorYellow
-                If style = 6 Then MasterColor = colorRed
+            Case DialogStyle.QuestionYN To DialogStyle.ExceptionYN 'Question
+                If style = DialogStyle.QuestionYN Then MasterColor = colorGreen
+                If style = DialogStyle.ConflictYN Then MasterColor = colorYellow
+                If style = DialogStyle.ExceptionYN Then MasterColor = colorRed
 
                 YesButton.Top = Height * TopPaddingPercentValue
                 NoButton.Top = Height * TopPaddingPercentValue
@@ -415,10 +415,10 @@ Public Class i68MsgBox
                 NoButton.Width = Width / 5
                 YesButton.Left = Width / 5 * 1
                 NoButton.Left = Width / 5 * 3
-            Case 7 To 9 'Question with Cancel
-                If style = 7 Then MasterColor = colorGreen
-                If style = 8 Then MasterColor = colorYellow
-                If style = 9 Then MasterColor = colorRed
+            Case DialogStyle.QuestionYNC To DialogStyle.ExceptionYNC 'Question with Cancel
+                If style = DialogStyle.QuestionYNC Then MasterColor = colorGreen
+                If style = DialogStyle.ConflictYNC Then MasterColor = colorYellow
+                If style = DialogStyle.ExceptionYNC Then MasterColor = colorRed
 
                 YesButton.Top = Height * TopPaddingPercentValue
                 NoButton.Top = Height * TopPaddingPercentValue
@@ -431,7 +431,7 @@ Public Class i68MsgBox
                 NoButton.Left = Width / 10 * 4
                 NullButton.Left = Width / 10 * 7
 
-            Case 10 'Generic Inputbox 
+            Case DialogStyle.GenericInput 'Generic Inputbox 
                 MasterColor = colorBlue
                 TopPaddingPercentValue = 0.7F
 
@@ -443,7 +443,7 @@ Public Class i68MsgBox
                 NullButton.Left = Width / 5 * 3
                 txtInput.Left = Width / 5 * 2
 
-            Case 11 'Range Inputbox 
+            Case DialogStyle.RangeInput 'Range Inputbox 
                 MasterColor = colorBlue
                 TopPaddingPercentValue = 0.7F
 
